@@ -145,6 +145,56 @@ Partial Public Class RepQF
     End Function
 
     ''' <summary>
+    ''' Per principal, each customer's share of a product's sales in the same months a year earlier
+    ''' times the product's QF of each period goes into arrQF. The product-periods spread here leave
+    ''' tmpQFSC, so PostCheck spreads the rest by brand. On failure the error is appended to Message
+    ''' after "||".
+    ''' </summary>
+    Private Function Calulate() As Boolean
+        Dim strSales As String = "", strCustSales As String = ""
+        Dim strFrom, strTo As String
+        Dim dsSales, dsCust As DataSet
+        Dim drS As DataRow
+        Dim idxProd, p, idxCust As Integer
+        Try
+            strFrom = PeriodArray(1)
+            strTo = PeriodArray(PeriodArray.Length - 1)
+            sqlBrandTotal = ""
+            sqlCustomerBrandTotal = ""
+            For Each drP As DataRow In sqlDB.doQueryDS(Principal).Tables(0).Rows
+                strSales = Sales_Totals_by_Period_Union(strFrom, strTo, drP("PrincipalID"), IIf(strSales = "", "", strSales & " UNION "))
+                strCustSales = Cust_Sales_Totals_by_Period_Union(strFrom, strTo, drP("PrincipalID"), IIf(strCustSales = "", "", strCustSales & " UNION "))
+                sqlBrandTotal = Brand_Sales_Totals_by_Period_Union(strFrom, strTo, drP("PrincipalID"), IIf(sqlBrandTotal = "", "", sqlBrandTotal & " UNION "))
+                sqlCustomerBrandTotal = Brand_Cust_Sales_Totals_by_Period_Union(strFrom, strTo, drP("PrincipalID"), IIf(sqlCustomerBrandTotal = "", "", sqlCustomerBrandTotal & " UNION "))
+            Next
+            If strSales = "" Then Return True
+
+            dsSales = sqlDB.doQueryDS(strSales)
+            dsCust = sqlDB.doQueryDS(strCustSales)
+            For Each drQF As DataRow In sqlDB.doQueryDS(Prod_Totals_by_Period(StartDate, EndDate)).Tables(0).Rows
+                idxProd = Array.IndexOf(ProdArray, drQF("mstProdCodeF"))
+                p = Array.IndexOf(PeriodArrayNew, drQF("strPeriod"))
+                drS = sqlDB.findRow(dsSales, 0, drQF("mstProdCodeF"))
+                If idxProd >= 0 And p > 0 And drS IsNot Nothing AndAlso drS("dblSales9L") <> 0 Then
+                    For Each drC As DataRow In dsCust.Tables(0).Rows
+                        idxCust = Array.IndexOf(CustArray, drC("strCustomerNo"))
+                        If drC("strProdCodeF") = drQF("mstProdCodeF") And idxCust >= 0 Then
+                            arrQF(idxProd, p, idxCust).dblSales += drC("dblSales9L")
+                            arrQF(idxProd, p, idxCust).dblPerc = arrQF(idxProd, p, idxCust).dblSales / drS("dblSales9L")
+                            arrQF(idxProd, p, idxCust).dblQF = arrQF(idxProd, p, idxCust).dblPerc * drQF("dblQF")
+                        End If
+                    Next
+                    sqlDB.doQueryDS("DELETE FROM tmpQFSC WHERE strProdCodeF = @p0 AND strPeriod = @p1", drQF("mstProdCodeF"), drQF("strPeriod"))
+                End If
+            Next
+            Return True
+        Catch ex As Exception
+            Message += "||" + ex.Message()
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Clears the whole period range in dwfQF. On failure the error is appended to Message after a
     ''' "||" separator.
     ''' </summary>

@@ -44,6 +44,20 @@ Public Class sqlDB
         Return DS
     End Function
 
+    ''' <summary>
+    ''' For new SQL: values(i) is passed as the parameter @p{i}.
+    ''' </summary>
+    Public Shared Function doQueryDS(ByVal strSQL As String, ByVal ParamArray values() As Object) As DataSet
+        Dim da As New SqlDataAdapter(strSQL, sqlDB.conn)
+        Dim DS As New DataSet
+        For i As Integer = 0 To values.Length - 1
+            da.SelectCommand.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        da.Fill(DS)
+
+        Return DS
+    End Function
+
     Public Shared Function getRow(ByVal strSQL As String) As DataRow
         Dim dsT As New SqlDataAdapter(strSQL, conn)
         Dim dsDS As New DataSet
