@@ -29,7 +29,7 @@ Public Class index
     Protected Sub btnLogin_click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLogin.Click
         '-----> Does an active Directory check
         Dim cSQL As New sqlDB
-        Dim strUserName As String = Page.Request.LogonUserIdentity.Name.ToUpper
+        Dim strUserName As String = Page.Request.ServerVariables("LOGON_USER").ToUpper
         Dim dsRetVal As DataSet
         lblMessage.text = strUserName & "<br>"
         Try
