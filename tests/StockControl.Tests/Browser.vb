@@ -110,7 +110,9 @@ Public Class Browser
     Private Function FieldName(id As String) As String
         If id.StartsWith("__") Then Return id
         Dim m As Match = Regex.Match(Html, "\bname=""([^""]*\$)?" & Regex.Escape(id) & """")
-        Return If(m.Success, m.Value.Substring(6, m.Value.Length - 7), id)
+        If m.Success Then Return m.Value.Substring(6, m.Value.Length - 7)
+        m = Regex.Match(Html, "\bid=""(\w+_)?" & Regex.Escape(id) & """")
+        Return If(m.Success, m.Groups(1).Value.Replace("_", "$") & id, id)
     End Function
 
     Private Shared Function Attribute(tag As String, name As String) As String
