@@ -66,7 +66,7 @@ Public Class Browser
         For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>")
             Dim type As String = Attribute(m.Value, "type")
             Dim name As String = Attribute(m.Value, "name")
-            If name Is Nothing OrElse type = "submit" OrElse type = "image" Then Continue For
+            If name Is Nothing OrElse type = "submit" OrElse type = "image" OrElse m.Value.Contains("disabled") Then Continue For
             If (type = "checkbox" OrElse type = "radio") AndAlso Not m.Value.Contains("checked") Then Continue For
             fields.Add(New KeyValuePair(Of String, String)(name, If(Attribute(m.Value, "value"), If(type = "checkbox", "on", ""))))
         Next
