@@ -246,7 +246,7 @@ Partial Public Class ProductPeriod
     End Sub
 
     Protected Sub ddlProduct_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ddlProduct.SelectedIndexChanged, _
-        ddlPeriod.SelectedIndexChanged
+        ddlPeriod.SelectedIndexChanged, btnLoad.Click
         Page.Validate()
         btnLoad.Enabled = False
 
