@@ -50,7 +50,10 @@
     <br /><asp:Label ID="lblReport" runat="server" />
     <asp:ValidationSummary ID="vsProductPeriod" runat="server" />
     <asp:SqlDataSource ID="sdsBrand" runat="server" ConnectionString="<%$ ConnectionStrings:csStockControl %>"
-        SelectCommand="SELECT BrandID, strBrand FROM mstBrand WHERE blnActive = 1 ORDER BY strBrand" />
+        SelectCommand="SELECT BrandID, strBrand FROM mstBrand WHERE blnActive = 1 ORDER BY strBrand">
+        <%-- declared, though empty, so that Mono restores the @UID that Page_Load adds for a brand manager --%>
+        <SelectParameters></SelectParameters>
+    </asp:SqlDataSource>
     <asp:SqlDataSource ID="sdsProduct" runat="server" DataSourceMode="DataSet" ConnectionString="<%$ ConnectionStrings:csStockControl %>"
         SelectCommand="SELECT LEFT(strProdCode, 5) AS mstProdCode, strLongProdDesc, refBrandID FROM mstProduct WHERE strProdCode LIKE '%F%' AND blnActive = 1 ORDER BY strLongProdDesc" />
     <asp:SqlDataSource ID="sdsPeriod" runat="server" ConnectionString="<%$ ConnectionStrings:csStockControl %>"

@@ -313,6 +313,44 @@ Partial Public Class ProductPeriod
 
     End Sub
 
+    Protected Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
+
+        If Page.IsValid And ddlProduct.SelectedIndex > 0 Then
+            Save()
+        End If
+
+    End Sub
+
+    Protected Sub btnPrint_Click(sender As Object, e As EventArgs) Handles btnPrint.Click
+        ExportExcel(dsExport, "ProductPeriod_" & strProdCode & "_" & strPeriod)
+    End Sub
+
+    Protected Sub btnPrintPivot_Click(sender As Object, e As EventArgs) Handles btnPrintPivot.Click
+        ExportExcel(dsExportPivot, "ProductPeriodPivot_" & strProdCode & "_" & strPeriod)
+    End Sub
+
+    ''' <summary>
+    ''' Sends the first table of ds as an Excel download (an HTML table, as BMAReport exports).
+    ''' </summary>
+    Private Sub ExportExcel(ByVal ds As DataSet, ByVal strFile As String)
+        Dim gv As New GridView()
+        gv.DataSource = ds
+        gv.DataBind()
+
+        Response.Clear()
+        Response.Buffer = True
+        Response.ContentType = "application/vnd.ms-excel"
+        Response.Charset = ""
+        Response.AddHeader("Content-Disposition", "attachment;filename=" & strFile & ".xls")
+
+        Me.EnableViewState = False
+        Dim tw As New System.IO.StringWriter()
+        Dim hw As New System.Web.UI.HtmlTextWriter(tw)
+        gv.RenderControl(hw)
+        Response.Write(tw.ToString())
+        Response.End()
+    End Sub
+
     Private Sub LoadSKUReport()
 
         Dim ds As DataSet
