@@ -62,6 +62,11 @@ Public Class Browser
     ''' field, as an unticked box).
     ''' </summary>
     Public Function Post(button As String, ParamArray changes As String()) As Browser
+        Return Upload(button, Nothing, Nothing, changes)
+    End Function
+
+    ''' <summary>Post, with a file (its text) in the file input fileInput.</summary>
+    Public Function Upload(button As String, fileInput As String, content As String, ParamArray changes As String()) As Browser
         Dim fields As New List(Of KeyValuePair(Of String, String))
         For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>")
             Dim type As String = Attribute(m.Value, "type")
@@ -87,8 +92,18 @@ Public Class Browser
             fields.RemoveAll(Function(f) f.Key = "__EVENTTARGET")
             fields.Add(New KeyValuePair(Of String, String)("__EVENTTARGET", buttonName))
         End If
-        Dim body As String = String.Join("&", fields.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(f.Value)))
-        Request("POST", New Uri(New Uri(Url), WebUtility.HtmlDecode(Attribute(Regex.Match(Html, "<form\b[^>]*>").Value, "action"))).ToString(), body)
+        Dim target As String = New Uri(New Uri(Url), WebUtility.HtmlDecode(Attribute(Regex.Match(Html, "<form\b[^>]*>").Value, "action"))).ToString()
+        If fileInput Is Nothing Then
+            Request("POST", target, String.Join("&", fields.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(f.Value))))
+            Return Me
+        End If
+        Dim body As New StringBuilder()
+        For Each f As KeyValuePair(Of String, String) In fields
+            body.Append("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
+        Next
+        body.Append("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & FieldName(fileInput) & """; filename=""extract.csv""" & vbCrLf &
+                    "Content-Type: text/csv" & vbCrLf & vbCrLf & content & vbCrLf & "--" & Boundary & "--" & vbCrLf)
+        Request("POST", target, body.ToString(), "multipart/form-data; boundary=" & Boundary)
         Return Me
     End Function
 
@@ -120,15 +135,17 @@ Public Class Browser
         Return If(m.Success, WebUtility.HtmlDecode(m.Groups(1).Value), Nothing)
     End Function
 
-    Private Sub Request(method As String, target As String, body As String)
+    Private Const Boundary As String = "----StockControlTests"
+
+    Private Sub Request(method As String, target As String, body As String, Optional contentType As String = "application/x-www-form-urlencoded")
         Do
             Dim req As HttpWebRequest = CType(WebRequest.Create(target), HttpWebRequest)
             req.Method = method
             req.AllowAutoRedirect = False
             If authorization IsNot Nothing Then req.Headers("Authorization") = authorization
             If body IsNot Nothing Then
-                req.ContentType = "application/x-www-form-urlencoded"
-                Using w As New StreamWriter(req.GetRequestStream())
+                req.ContentType = contentType
+                Using w As New StreamWriter(req.GetRequestStream(), New UTF8Encoding(False))
                     w.Write(body)
                 End Using
             End If
