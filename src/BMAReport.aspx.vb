@@ -38,8 +38,8 @@ Public Class BMAReport
         Dim month As String = ddlPeriod.SelectedValue.Substring(4, 2)
         'yyyymm prior to updating, start with initial month
         Dim startMonth As String = CInt(strPeriod)
-        'prior month is 1 or 2 so most recent month from last year
-        If CInt(month) = 1 Or CInt(month) = 2 Then
+        'January: the twelve months end in December of the same year
+        If CInt(month) = 1 Then
             monthEndDate = CInt(strPeriod) + 11
         Else
             monthEndDate = CInt(strPeriod) + 99

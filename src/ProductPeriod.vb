@@ -372,7 +372,7 @@ Partial Public Class ProductPeriod
             intYear = strDate.Substring(0, 4)
             intMonth = strDate.Substring(4, 2)
 
-            If CInt(intMonth) = 1 Or CInt(intMonth) = 2 Then
+            If CInt(intMonth) = 1 Then
                 intEndDate = CType(strDate, Integer) + 11
             Else
                 intEndDate = CType(strDate, Integer) + 99
