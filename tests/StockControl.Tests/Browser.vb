@@ -37,7 +37,7 @@ Public Class Browser
         Return dir
     End Function
 
-    Private Shared Sub EnsureRunning()
+    Public Shared Sub EnsureRunning()
         If started Then Return
         Try
             WebRequest.Create(Address).GetResponse().Close()

@@ -1,6 +1,7 @@
 ''' <summary>Test data, written through sqlDB as the program writes it.</summary>
 Public Module Data
     Public Function Sql(statement As String, ParamArray values() As Object) As DataTable
+        Browser.EnsureRunning()
         Dim ds As DataSet = sqlDB.doQueryDS(statement, values)
         Return If(ds.Tables.Count > 0, ds.Tables(0), Nothing)
     End Function

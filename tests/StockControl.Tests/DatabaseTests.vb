@@ -3,7 +3,7 @@ Imports Xunit
 ''' <summary>The database through sqlDB, as the program reaches it.</summary>
 Public Class DatabaseTests
     Public Sub New()
-        Dim site As New Browser(Nothing) ' the program, with its database, is running
+        Browser.EnsureRunning()
     End Sub
 
     <Fact>
