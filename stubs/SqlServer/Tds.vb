@@ -109,10 +109,7 @@ Public Class TdsSession
             pg = New NpgsqlConnection(Program.ConnectionString)
             pg.Open()
         Catch ex As Exception
-            Return Tokens(Sub(w)
-                              ErrorToken(w, ex.Message)
-                              Done(w, TOKEN_DONE, 2, 0)
-                          End Sub)
+            Return Tokens(Sub(w) Failed(w, ex.Message, TOKEN_DONE))
         End Try
         Return Tokens(Sub(w)
                           WithLength(w, &HE3, Sub(b)
@@ -157,10 +154,7 @@ Public Class TdsSession
                 values.Add(New KeyValuePair(Of String, String)(name, ReadValue(r)))
             End While
         Catch ex As Exception
-            Return Tokens(Sub(w)
-                              ErrorToken(w, ex.Message)
-                              Done(w, TOKEN_DONEPROC, 2, 0)
-                          End Sub)
+            Return Tokens(Sub(w) Failed(w, ex.Message, TOKEN_DONEPROC))
         End Try
         Return Execute(values(0).Value, values.Skip(2).ToList(), True)
     End Function
@@ -250,8 +244,7 @@ Public Class TdsSession
                         Done(w, TOKEN_DONE, 0, 0)
                     End If
                 Catch ex As Exception
-                    ErrorToken(w, ex.Message)
-                    Done(w, If(rpc, TOKEN_DONEPROC, TOKEN_DONE), 2, 0)
+                    Failed(w, ex.Message, If(rpc, TOKEN_DONEPROC, TOKEN_DONE))
                 End Try
             End Sub)
     End Function
@@ -347,7 +340,8 @@ Public Class TdsSession
         w.Write(count)
     End Sub
 
-    Private Shared Sub ErrorToken(w As BinaryWriter, message As String)
+    ''' <summary>An ERROR token, so that SqlClient throws with the message, and the DONE that ends in error.</summary>
+    Private Shared Sub Failed(w As BinaryWriter, message As String, doneToken As Byte)
         WithLength(w, &HAA, Sub(b)
                                 b.Write(50000)
                                 b.Write(CByte(1))   ' state
@@ -358,6 +352,7 @@ Public Class TdsSession
                                 BVarchar(b, "")
                                 b.Write(1)
                             End Sub)
+        Done(w, doneToken, 2, 0)
     End Sub
 
     Private Shared Sub BVarchar(w As BinaryWriter, text As String)

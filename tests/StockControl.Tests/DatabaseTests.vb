@@ -27,6 +27,7 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub AFailingQueryThrows()
-        Assert.ThrowsAny(Of Exception)(Sub() sqlDB.doQueryDS("SELECT nothing FROM noSuchTable"))
+        Dim ex As SqlClient.SqlException = Assert.Throws(Of SqlClient.SqlException)(Sub() sqlDB.doQueryDS(New sqlDB().sql_get_Brand(0) & " ORDER BY noSuchColumn"))
+        Assert.Contains("nosuchcolumn", ex.Message.ToLower())
     End Sub
 End Class
