@@ -35,7 +35,10 @@ Public Module Stock
 
     ''' <summary>A stock item (code + F) of the brand; returns its five-character code.</summary>
     Public Function Product(brand As Integer, description As String, Optional category As String = "Red", Optional varietal As String = "Shiraz", Optional pack As Integer = 12, Optional size As Integer = 750) As String
-        Dim code As String = random.Next(10000, 99999).ToString()
+        Dim code As String
+        Do ' a code no earlier run has used
+            code = random.Next(10000, 99999).ToString()
+        Loop While Sql("SELECT mstProdCode FROM stkProductPeriod WHERE mstProdCode = @p0 UNION SELECT strProdCode FROM mstProduct WHERE strProdCode = @p1", code, code & "F").Rows.Count > 0
         Sql("INSERT INTO mstProduct (strProdCode, strProductDesc, strLongProdDesc, refBrandID, intPack, intSize, dblFlat, strCategory2, strBrandVarietal, blnActive) VALUES (@p0, @p1, @p1, @p2, @p3, @p4, 1, @p5, @p6, 1)",
             code & "F", description, brand, pack, size, category, varietal)
         Return code
