@@ -3,7 +3,12 @@ Imports System.Data.SqlClient
 Imports System.Web.Configuration
 Public Class sqlDB
     Public Shared ci As Globalization.CultureInfo
-    Public Shared conn As New SqlConnection(WebConfigurationManager.ConnectionStrings("csStockControl").ToString())
+    ''' <summary>A connection of its own for each use (from the pool), so requests at the same time do not share one.</summary>
+    Public Shared ReadOnly Property conn As SqlConnection
+        Get
+            Return New SqlConnection(WebConfigurationManager.ConnectionStrings("csStockControl").ToString())
+        End Get
+    End Property
     Public Shared UNAME As String = WebConfigurationManager.AppSettings("UNAME")
 #Region "Security Query's"
 #End Region

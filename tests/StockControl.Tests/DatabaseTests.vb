@@ -26,6 +26,11 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub QueriesAtTheSameTimeEachGetTheirOwnAnswer()
+        Threading.Tasks.Parallel.For(0, 40, Sub(i) Assert.Equal(i, CInt(sqlDB.doQueryDS("SELECT @p0 AS n", i).Tables(0).Rows(0)(0))))
+    End Sub
+
+    <Fact>
     Public Sub AFailingQueryThrows()
         Dim ex As SqlClient.SqlException = Assert.Throws(Of SqlClient.SqlException)(Sub() sqlDB.doQueryDS(New sqlDB().sql_get_Brand(0) & " ORDER BY noSuchColumn"))
         Assert.Contains("nosuchcolumn", ex.Message.ToLower())
