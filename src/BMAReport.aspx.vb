@@ -8,7 +8,7 @@ Public Class BMAReport
 
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        WebConfigurationManager.AppSettings("strPage") = "Variance Report"
+        Session("strPage") = "Variance Report"
         strDate = DateTime.Now.ToString("yyyyMM")
         strPeriod = ddlPeriod.SelectedValue
         If Page.IsPostBack Then

@@ -22,7 +22,7 @@ Public Class BrandDetails
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
-            WebConfigurationManager.AppSettings("strPage") = "BrandDetails"
+            Session("strPage") = "BrandDetails"
             ' A missing BID converts to 0, which puts the page in add mode.
             BrandID = Request.QueryString("BID")
             Try

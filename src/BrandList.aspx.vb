@@ -6,8 +6,8 @@ Public Class BrandList
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
-            If WebConfigurationManager.AppSettings("strPage") = "BrandDetails" Then
-                gvBrand.PageIndex = CInt(WebConfigurationManager.AppSettings("intListIndex"))
+            If Session("strPage") = "BrandDetails" Then
+                gvBrand.PageIndex = CInt(Session("intListIndex"))
             End If
             gvBrand.PageSize = WebConfigurationManager.AppSettings("PAGESIZE")
         End If

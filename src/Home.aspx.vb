@@ -13,8 +13,8 @@ Public Class Home
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
-            ' Records this page's name in app settings on first load only, not on postbacks.
-            WebConfigurationManager.AppSettings("strPage") = "Home"
+            ' Records this page's name in the session on first load only, not on postbacks.
+            Session("strPage") = "Home"
         End If
     End Sub
 

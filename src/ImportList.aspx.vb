@@ -10,7 +10,7 @@ Public Class ImportList
     End Sub
     Private Sub MyLoadPage()
         Dim db As New sqlDB
-        WebConfigurationManager.AppSettings("strPage") = "ImportList"
+        Session("strPage") = "ImportList"
 
         Dim str As String
         Dim strTable As String

@@ -282,7 +282,7 @@ Partial Public Class ProductPeriod
 
             If Save() Then
 
-                If WebConfigurationManager.AppSettings("UGROUP").ToLower.Contains("brand") Then
+                If Session("UGROUP").ToLower.Contains("brand") Then
 
                     sqlDB.doQueryDS("DELETE FROM stkConfirm WHERE mstProdCode = '" & Replace(strProdCode, "'", "''") & "' AND mstPeriod = '" & Replace(strPeriod, "'", "''") & "'")
 
@@ -294,7 +294,7 @@ Partial Public Class ProductPeriod
 
                 End If
 
-                If WebConfigurationManager.AppSettings("UGROUP").ToLower.Contains("shipping") Then
+                If Session("UGROUP").ToLower.Contains("shipping") Then
 
                     sqlDB.doQueryDS("DELETE FROM stkConfirmSM WHERE mstProdCode = '" & Replace(strProdCode, "'", "''") & "' AND mstPeriod = '" & Replace(strPeriod, "'", "''") & "'")
 

@@ -356,7 +356,7 @@ Partial Public Class RepQF
     Public Function insert_QF(ByVal strProdCode As String, ByVal strPeriod As String, ByVal strCustomerNo As String, ByVal dblQF9L As Double, ByVal dblPercentage As Double) As String
         Return "INSERT INTO dwfQF (strPeriod, strProdCode, strCustomerNo, dblBudget9l, dblPercentage, strLastUser, dtStamp) " & _
             "VALUES ('" & sqlText(strPeriod) & "', '" & sqlText(strProdCode) & "', '" & sqlText(strCustomerNo) & "', " & dblQF9L & ", " & dblPercentage & ", '" & _
-            WebConfigurationManager.AppSettings("UNAME") & "','" & sqlDB.dbDate() & "')"
+            HttpContext.Current.Session("UNAME") & "','" & sqlDB.dbDate() & "')"
     End Function
 
     Public ReadOnly Property Brand_Sales_Totals_by_Period_Union(ByVal strStartDate As String, ByVal strEndDate As String, ByVal refPrincipalID As Integer, ByVal Union As String) As String

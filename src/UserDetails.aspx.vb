@@ -11,7 +11,7 @@ Public Class UserDetails
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
-            WebConfigurationManager.AppSettings("strPage") = "UserDetails"
+            Session("strPage") = "UserDetails"
 
             Try ' to work out if UserID is numeric
                 UserID = Request.QueryString("UID")

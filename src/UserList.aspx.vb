@@ -6,8 +6,8 @@ Public Class UserList
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
-            If WebConfigurationManager.AppSettings("strPage") = "UserDetails" Then
-                gvUser.PageIndex = WebConfigurationManager.AppSettings("intListIndex")
+            If Session("strPage") = "UserDetails" Then
+                gvUser.PageIndex = Session("intListIndex")
             End If
 
             Try

@@ -20,7 +20,7 @@ Public Class index
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         '-----> Logging out
         FormsAuthentication.SignOut()
-        WebConfigurationManager.AppSettings("UDOMAIN") = ""
+        Session("UDOMAIN") = ""
 
         '-----> ready
         txtUser.Focus()
@@ -39,11 +39,11 @@ Public Class index
             '-----> Evaluate
             If dsRetVal.Tables(0).Rows.Count > 0 Then
                 '-----> Give access
-                WebConfigurationManager.AppSettings("UNAME") = dsRetVal.Tables(0).Rows(0)("strUserName")
-                WebConfigurationManager.AppSettings("UDOMAIN") = dsRetVal.Tables(0).Rows(0)("strDomainLogin")
-                WebConfigurationManager.AppSettings("UID") = dsRetVal.Tables(0).Rows(0)("UserID")
-                WebConfigurationManager.AppSettings("UGROUP") = dsRetVal.Tables(0).Rows(0)("strGroupSC")
-                WebConfigurationManager.AppSettings("UGROUPID") = dsRetVal.Tables(0).Rows(0)("refUserGroupID")
+                Session("UNAME") = dsRetVal.Tables(0).Rows(0)("strUserName")
+                Session("UDOMAIN") = dsRetVal.Tables(0).Rows(0)("strDomainLogin")
+                Session("UID") = dsRetVal.Tables(0).Rows(0)("UserID")
+                Session("UGROUP") = dsRetVal.Tables(0).Rows(0)("strGroupSC")
+                Session("UGROUPID") = dsRetVal.Tables(0).Rows(0)("refUserGroupID")
 
                 Threading.Thread.Sleep(13)
                 sqlDB.doQueryDS("INSERT INTO mstUsageLog(mstUserID, dtStamp, strSystem) VALUES (" & dsRetVal.Tables(0).Rows(0)("UserID") & ", '" & Date.Now.ToString("yyyyMMddHHmmss") & "', 'StockControl')")
@@ -53,12 +53,12 @@ Public Class index
                 '-----> Logging out
                 lblMessage.text += "<i>Insufficient Access.</i><BR>Login is controlled through the Active Directory, <BR>Please contact _ if your require access."
                 FormsAuthentication.SignOut()
-                WebConfigurationManager.AppSettings("UDOMAIN") = ""
+                Session("UDOMAIN") = ""
             End If
         Catch ex As Exception
             lblMessage.text += "<i>A error has occured, please contact the system administrator.</i><BR>" & ex.Message & ex.StackTrace & "<BR><BR>" & sqlDB.conn.ConnectionString
             FormsAuthentication.SignOut()
-            WebConfigurationManager.AppSettings("UDOMAIN") = ""
+            Session("UDOMAIN") = ""
         End Try
     End Sub
 

@@ -4,7 +4,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' The running site as a browser uses it: basic credentials for the sign-in stand-in, GET, and
+''' The running site as a browser uses it: basic credentials for the sign-in stand-in, its cookies, GET, and
 ''' post-back of the current page's form with __VIEWSTATE and __EVENTVALIDATION. Starts the program
 ''' with stubs/start when nothing answers.
 ''' </summary>
@@ -12,6 +12,7 @@ Public Class Browser
     Public Const Address As String = "http://127.0.0.1:8080/"
     Private Shared started As Boolean
     Private ReadOnly authorization As String
+    Private ReadOnly cookies As New CookieContainer()
     Public Url As String
     Public Html As String
     Public Status As Integer
@@ -142,6 +143,7 @@ Public Class Browser
             Dim req As HttpWebRequest = CType(WebRequest.Create(target), HttpWebRequest)
             req.Method = method
             req.AllowAutoRedirect = False
+            req.CookieContainer = cookies
             If authorization IsNot Nothing Then req.Headers("Authorization") = authorization
             If body IsNot Nothing Then
                 req.ContentType = contentType

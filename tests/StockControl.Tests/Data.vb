@@ -6,6 +6,20 @@ Public Module Data
         Return If(ds.Tables.Count > 0, ds.Tables(0), Nothing)
     End Function
 
+    ''' <summary>The statement that sqlDB builds in a request of a signed-in user named tests (it stamps the session's UNAME).</summary>
+    Public Function SignedIn(statement As Func(Of sqlDB, String)) As String
+        Dim db As New sqlDB() ' its Shared fields read the configuration outside the request
+        Web.HttpContext.Current = New Web.HttpContext(New Web.HttpRequest("", Browser.Address, ""), New Web.HttpResponse(IO.TextWriter.Null))
+        Web.SessionState.SessionStateUtility.AddHttpSessionStateToContext(Web.HttpContext.Current, New Web.SessionState.HttpSessionStateContainer("tests",
+            New Web.SessionState.SessionStateItemCollection(), Nothing, 20, True, Web.HttpCookieMode.UseCookies, Web.SessionState.SessionStateMode.InProc, False))
+        Web.HttpContext.Current.Session("UNAME") = "tests"
+        Try
+            Return statement(db)
+        Finally
+            Web.HttpContext.Current = Nothing
+        End Try
+    End Function
+
     ''' <summary>A fresh name, so runs against the same database do not meet.</summary>
     Public Function Unique(prefix As String) As String
         Return prefix & " " & Guid.NewGuid().ToString("N").Substring(0, 10)

@@ -18,7 +18,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub ABrandSavedActiveReadsBackActive()
         Dim name As String = "Db brand " & Guid.NewGuid().ToString("N")
-        sqlDB.doQueryDS(New sqlDB().sql_insert_Brand(name, 3, 2.5, 0, 0, True))
+        sqlDB.doQueryDS(SignedIn(Function(db) db.sql_insert_Brand(name, 3, 2.5, 0, 0, True)))
         Dim r As DataRow = sqlDB.getRow(New sqlDB().sql_get_Brand(name))
         Assert.True(r("blnActive"))
         Assert.Equal(2.5, r("dblVariance"))

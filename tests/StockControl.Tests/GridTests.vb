@@ -91,10 +91,10 @@ Public Class GridTests
     <Fact>
     Public Sub EditRightsFollowTheUsersGroup()
         Const fromThisMonth As String = "---EEEEEEEEEEEE", fromNextMonth As String = "----EEEEEEEEEEE", none As String = "---------------"
-        Dim b As Browser = Browser.LoggedIn().Open(d.Url(d.A1))
-        Assert.Equal({fromThisMonth, fromThisMonth}, {Rights(b, "txtBMA"), Rights(b, "txtOrders")})
+        Dim admin As Browser = Browser.LoggedIn().Open(d.Url(d.A1))
+        Assert.Equal({fromThisMonth, fromThisMonth}, {Rights(admin, "txtBMA"), Rights(admin, "txtOrders")})
 
-        b = Browser.LoggedIn("CORP\BRANDMGR", "brand").Open(d.Url(d.A1))
+        Dim b As Browser = Browser.LoggedIn("CORP\BRANDMGR", "brand").Open(d.Url(d.A1))
         Assert.Equal({fromNextMonth, none}, {Rights(b, "txtBMA"), Rights(b, "txtOrders")})
         Assert.DoesNotContain("value=""" & d.BrandB & """", b.Html)
         b.Open(d.Url(d.B1))
@@ -114,6 +114,9 @@ Public Class GridTests
         User("CORP\BRANDMGR2", "Viewer One", CInt(Sql("SELECT UserGroupID FROM mstUserGroup WHERE strUserGroup = 'Viewer'").Rows(0)(0)))
         b = Browser.LoggedIn("CORP\BRANDMGR2", "brand").Open(d.Url(d.A1))
         Assert.Equal({none, none}, {Rights(b, "txtBMA"), Rights(b, "txtOrders")})
+        ' the others' logins leave the first browser's rights as they were
+        admin.Open(d.Url(d.A1))
+        Assert.Equal({fromThisMonth, fromThisMonth}, {Rights(admin, "txtBMA"), Rights(admin, "txtOrders")})
     End Sub
 
     <Fact>

@@ -4,13 +4,12 @@ Imports Xunit
 Public Class ImportTests
     <Fact>
     Public Sub TheListShowsTheStepsDonePerPeriodAndImportOpensThePage()
-        Dim db As New sqlDB()
         Sql("DELETE FROM stkImportLog WHERE mstPeriod IN ('200501', '200502')")
-        sqlDB.doQueryDS(db.sql_Insert_ImportLog("200501"))
-        sqlDB.doQueryDS(db.sql_Update_ImportLog("200501", "blnCognos14"))
-        sqlDB.doQueryDS(db.sql_Update_ImportLog("200501", "blnStock"))
-        sqlDB.doQueryDS(db.sql_Insert_ImportLog("200502"))
-        sqlDB.doQueryDS(db.sql_Update_ImportLog("200502", "blnCognos14"))
+        sqlDB.doQueryDS(SignedIn(Function(db) db.sql_Insert_ImportLog("200501")))
+        sqlDB.doQueryDS(SignedIn(Function(db) db.sql_Update_ImportLog("200501", "blnCognos14")))
+        sqlDB.doQueryDS(SignedIn(Function(db) db.sql_Update_ImportLog("200501", "blnStock")))
+        sqlDB.doQueryDS(SignedIn(Function(db) db.sql_Insert_ImportLog("200502")))
+        sqlDB.doQueryDS(SignedIn(Function(db) db.sql_Update_ImportLog("200502", "blnCognos14")))
         Dim b As Browser = Browser.LoggedIn().Open("ImportList.aspx")
         Assert.Contains(">Period</td>", b.Html)
         Assert.Contains(">Cognos14</td>", b.Html)
