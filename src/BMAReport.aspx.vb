@@ -3,8 +3,8 @@ Imports System.Web.UI.WebControls
 Public Class BMAReport
     Inherits System.Web.UI.Page
     Dim db As New sqlDB
-    Private Shared strDate As String
-    Private Shared strPeriod As String
+    Private strDate As String
+    Private strPeriod As String
 
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

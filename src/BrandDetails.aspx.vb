@@ -12,10 +12,17 @@ Imports System.Data.SqlClient
 Public Class BrandDetails
     Inherits System.Web.UI.Page
     ''' <summary>
-    ''' Shared, so one value serves every request; Save uses the ID from the most recent first load
-    ''' of this page.
+    ''' The brand this page opened (0 for a new one): the page's own, kept in its view state across
+    ''' postbacks, so Save uses the ID that this page's first load set.
     ''' </summary>
-    Private Shared BrandID As Integer
+    Private Property BrandID As Integer
+        Get
+            Return ViewState("BrandID")
+        End Get
+        Set(ByVal value As Integer)
+            ViewState("BrandID") = value
+        End Set
+    End Property
     Private Shared intMonths As Integer
     Dim db As New sqlDB
     Private Shared strBrand As String = ""

@@ -9,28 +9,28 @@ Partial Public Class ProductPeriod
                                     "lblRepack", "lblClosing", "lblMC", "lblLastUser", "lblDT",
                                     "lblLastUserSM", "lblLastEditSM"}
     ''' <summary>
-    ''' Shared fields live once per application domain, so every request and every user of this page
-    ''' reads and writes the same arrays. VB gives upper bounds here: arrGrid is 16 rows (0 to 15),
+    ''' This page's own grid as loaded (kept across postbacks with the view state, as the fields of
+    ''' ProductPeriod.aspx.vb). VB gives upper bounds here: arrGrid is 16 rows (0 to 15),
     ''' one per entry in strColumn, by 15 columns (0 to 14), the same count as the labels lblP1 to
     ''' lblP15.
     ''' </summary>
-    Shared arrGrid(15, 14) As Object
+    Private arrGrid(15, 14) As Object
     ''' <summary>
     ''' 12 rows (0 to 11) by 15 columns (0 to 14).
     ''' </summary>
-    Shared arrDec(11, 14) As Object
+    Private arrDec(11, 14) As Object
     ''' <summary>
     ''' 2 rows (0 to 1) by 15 columns (0 to 14).
     ''' </summary>
-    Shared arrAdditional(1, 14) As Object
+    Private arrAdditional(1, 14) As Object
     ''' <summary>
-    ''' Shared like the arrays, so one value is seen by every request.
+    ''' Whether this request loads the grid at PreRenderComplete.
     ''' </summary>
-    Shared blnLoad As Object = False
+    Private blnLoad As Object = False
     ''' <summary>
-    ''' Shared, so one value applies to every request.
+    ''' The brand's target months of cover, from the last load.
     ''' </summary>
-    Shared dblVariance As Double = 2.5
+    Private dblVariance As Double = 2.5
 
     ''' <summary>
     ''' Each page instance creates its own sqlDB in the constructor, so it exists before any page

@@ -126,19 +126,21 @@ Partial Public Class ProductPeriod
     Protected WithEvents sdsVarietal As SqlDataSource
 
     ''' <summary>
-    ''' These Shared fields belong to the type, not to a page instance, so one value is held for
-    ''' every request and every user in the application domain. A value set while serving one user's
-    ''' postback is what the next request reads, whoever sent it. Creating a new page object for
-    ''' each request does not reset them.
+    ''' What this page loaded, its own: SaveViewState sends these (and the grid's arrays) with the
+    ''' page's view state and LoadViewState takes them back on each postback, so two users' pages
+    ''' do not meet.
     ''' </summary>
-    Private Shared strProdCode As String
-    Private Shared strPeriod As String
-    Private Shared strStartDate As String
-    Private Shared strEndDate As String
+    Private strProdCode As String
+    Private strPeriod As String
+    Private strStartDate As String
+    Private strEndDate As String
+    ''' <summary>
+    ''' The current month (yyyyMM), the same for every user: Shared, as monthDiff reads it.
+    ''' </summary>
     Private Shared strDate As String
-    Private Shared strVarietal As String
-    Private Shared strCatagory As String
-    Private Shared intBrandID As Integer
+    Private strVarietal As String
+    Private strCatagory As String
+    Private intBrandID As Integer
     ''' <summary>
     ''' Matches the fifteen numbered controls declared in each row below, with suffixes 1 to 15.
     ''' Raising it without also declaring controls such as lblClosing16 and txtOrders16 leaves the
@@ -146,14 +148,41 @@ Partial Public Class ProductPeriod
     ''' </summary>
     Private Const INTROWS As Integer = 15
     ''' <summary>
-    ''' Unlike the fields below it, this one is not Shared. Each request gets its own page object,
-    ''' so it starts as Nothing every time and has to be set within that request before use.
+    ''' Each request gets its own page object, so this starts as Nothing every time and has to be
+    ''' set within that request before use.
     ''' </summary>
     Private db As sqlDB
     ''' <summary>
-    ''' Like the Shared strings above, one DataSet here serves all requests at once. Replacing it
-    ''' during one request changes what every other request sees.
+    ''' The grid and the pivot as last loaded, for Print and Print pivot: the user's own, in the
+    ''' session (in the view state they would weigh on every postback).
     ''' </summary>
-    Private Shared dsExport As DataSet
-    Private Shared dsExportPivot As DataSet
+    Private Property dsExport As DataSet
+        Get
+            Return Session("dsExport")
+        End Get
+        Set(ByVal value As DataSet)
+            Session("dsExport") = value
+        End Set
+    End Property
+    Private Property dsExportPivot As DataSet
+        Get
+            Return Session("dsExportPivot")
+        End Get
+        Set(ByVal value As DataSet)
+            Session("dsExportPivot") = value
+        End Set
+    End Property
+
+    Protected Overrides Function SaveViewState() As Object
+        Return New Object() {MyBase.SaveViewState(), strProdCode, strPeriod, strStartDate, strEndDate, strVarietal, strCatagory, intBrandID,
+                             arrGrid, arrAdditional, dblVariance}
+    End Function
+
+    Protected Overrides Sub LoadViewState(ByVal savedState As Object)
+        Dim state As Object() = savedState
+        MyBase.LoadViewState(state(0))
+        strProdCode = state(1) : strPeriod = state(2) : strStartDate = state(3) : strEndDate = state(4)
+        strVarietal = state(5) : strCatagory = state(6) : intBrandID = state(7)
+        arrGrid = state(8) : arrAdditional = state(9) : dblVariance = state(10)
+    End Sub
 End Class

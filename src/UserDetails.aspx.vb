@@ -6,7 +6,15 @@ Public Class UserDetails
     Dim db As New sqlDB
 
     Private Shared UserName As String = ""
-    Private Shared UserID As Integer
+    ''' <summary>The user this page opened (0 for a new one): the page's own, kept in its view state across postbacks.</summary>
+    Private Property UserID As Integer
+        Get
+            Return ViewState("UserID")
+        End Get
+        Set(ByVal value As Integer)
+            ViewState("UserID") = value
+        End Set
+    End Property
     Dim refUserType As Integer = Nothing
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -1,4 +1,4 @@
 Imports Xunit
 
-' The program keeps the signed-in user and the loaded grid in application-wide state: one test at a time.
+' The tests share one database (User() replaces a login's row, the QF run empties tmpQFSC): one test at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>

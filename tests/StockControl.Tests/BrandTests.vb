@@ -48,6 +48,7 @@ Public Class BrandTests
         b.Open("BrandDetails.aspx?BID=" & row("BrandID"))
         Assert.Equal("4", b.Text("txtMonths"))
         Assert.Contains("selected=""selected"" value=""" & manager & """", b.Html)
+        Browser.LoggedIn().Open("BrandDetails.aspx") ' meanwhile another administrator opens a new brand
         b.Post("btnSave", "chkActive", Nothing, "txtMonths", "12", "txtVariance", "0")
         Assert.Equal(1, Sql("SELECT * FROM mstBrand WHERE BrandID = @p0 AND blnActive = 0 AND intLeadMonths = 12 AND dblVariance = 0", row("BrandID")).Rows.Count)
         b.Open("BrandList.aspx").Post("btnSearch", "txtBrand", name).Post("ddlStatus", "ddlStatus", "1")

@@ -13,6 +13,11 @@ Public Class SaveTests
         Return Browser.LoggedIn(account, password).Open("ProductPeriod.aspx?B=" & brandId & "&P=" & Period(0) & "&PC=" & code)
     End Function
 
+    ''' <summary>Meanwhile another user loads another product.</summary>
+    Private Sub Meanwhile()
+        Browser.LoggedIn().Open("ProductPeriod.aspx?B=" & brandId & "&P=" & Period(-12) & "&PC=" & Product(brandId, Unique("Other")))
+    End Sub
+
     Private Function Stored(month As Integer) As DataRow
         Return Sql("SELECT * FROM stkProductPeriod WHERE mstProdCode = @p0 AND mstPeriod = @p1", code, Period(month - 4)).Rows(0)
     End Function
@@ -20,7 +25,9 @@ Public Class SaveTests
     <Fact>
     Public Sub EachGroupSavesWhatItMayAndTheBalancesAreRecalculated()
         Dim closing15 As Double = Stored(15)("dblClosing")
-        Load("CORP\BRANDMGR", "brand").Post("btnSave", "txtBMA6", "70")
+        Dim manager As Browser = Load("CORP\BRANDMGR", "brand")
+        Meanwhile()
+        manager.Post("btnSave", "txtBMA6", "70")
         Assert.Equal({70.0, 40.0, "Brand Manager One"}, {Stored(6)("dblBMA"), Stored(6)("dblOrders"), Stored(6)("strLastUser")})
         Assert.Equal(closing15 - 50, Stored(15)("dblClosing"))
         Assert.Equal(Stored(6)("dblClosing"), Stored(7)("dblOpening"))
@@ -64,7 +71,9 @@ Public Class SaveTests
 
     <Fact>
     Public Sub PrintAndPrintPivotSendExcelFiles()
-        Dim b As Browser = Load("CORP\ADMIN", "admin").Post("btnPrint")
+        Dim b As Browser = Load("CORP\ADMIN", "admin")
+        Meanwhile()
+        b.Post("btnPrint")
         Assert.Equal("attachment;filename=ProductPeriod_" & code & "_" & Period(0) & ".xls", b.Disposition)
         Assert.Contains("<td>" & Period(-3) & "</td><td>500</td><td>10</td><td>20</td>", b.Html)
 

@@ -43,6 +43,7 @@ Public Class UserTests
         b.Open("UserDetails.aspx?UID=" & id)
         Assert.Equal(name, b.Text("txtUser"))
         Assert.Contains("selected=""selected"" value=""4""", b.Html)
+        Browser.LoggedIn().Open("UserDetails.aspx") ' meanwhile another administrator opens a new user
         b.Post("btnSave", "txtUser", name & " changed", "ddlUserType", "3")
         Assert.Equal(1, Sql("SELECT * FROM mstUser WHERE UserID = @p0 AND strUserName = @p1 AND refUserGroupID = 3", id, name & " changed").Rows.Count)
         Assert.EndsWith("/UserList.aspx", b.Open("UserDetails.aspx?UID=" & id).Post("btnClose").Url)
