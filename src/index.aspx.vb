@@ -56,7 +56,8 @@ Public Class index
                 Session("UDOMAIN") = ""
             End If
         Catch ex As Exception
-            lblMessage.text += "<i>A error has occured, please contact the system administrator.</i><BR>" & ex.Message & ex.StackTrace & "<BR><BR>" & sqlDB.conn.ConnectionString
+            lblMessage.text += "<i>A error has occured, please contact the system administrator.</i><BR>"
+            If blnDebug Then lblMessage.text += ex.Message & ex.StackTrace & "<BR><BR>" & sqlDB.conn.ConnectionString
             FormsAuthentication.SignOut()
             Session("UDOMAIN") = ""
         End Try
