@@ -197,13 +197,13 @@ Public Class sqlDB
 
 #Region "Brand"
     Function sql_get_Brand(ByVal strBrand As String) As String
-        Return "Select * From mstBrand WHERE strBrand = '" & strBrand & "'"
+        Return "Select * From mstBrand WHERE strBrand = '" & CleanString(strBrand) & "'"
     End Function
     Function sql_get_Brand(ByVal BrandID As Integer) As String
         Return "Select * From mstBrand WHERE BrandID = " & BrandID
     End Function
     Function sql_get_Brand(ByVal strBrand As String, ByVal BrandID As Integer) As String
-        Return "Select * From mstBrand WHERE BrandID <> " & BrandID & " AND strBrand = '" & strBrand & "'"
+        Return "Select * From mstBrand WHERE BrandID <> " & BrandID & " AND strBrand = '" & CleanString(strBrand) & "'"
     End Function
     Function sql_insert_Brand(ByVal strBrand As String, ByVal intMonths As Integer, ByVal dblVariance As Double, ByVal intBrandManager As Integer, intBrandManager2 As Integer, ByVal blnActive As Integer) As String
         Return "INSERT INTO mstBrand (strBrand, intLeadMonths, dblVariance, refBrandManagerID, refBrandManager2ID, strLastUser, dtStamp, blnActive) VALUES ('" & CleanString(strBrand) & "', " & intMonths & ", " & dblVariance & ", " & intBrandManager & ", " & intBrandManager2 & ", '" & HttpContext.Current.Session("UNAME") & "','" & dbDate() & "'," & blnActive & " )"

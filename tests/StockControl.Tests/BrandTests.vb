@@ -63,7 +63,7 @@ Public Class BrandTests
 
     <Fact>
     Public Sub NameLeadMonthsVarianceAndUniqueNameAreChecked()
-        Dim other As String = Unique("Taken")
+        Dim other As String = Unique("Taken's")
         Brand(other, True)
         Dim b As Browser = Browser.LoggedIn().Open("BrandDetails.aspx")
         Assert.Equal("Brand name required.", b.Post("btnSave", "txtBrand", " ").Text("lblMessage"))
