@@ -85,14 +85,14 @@ Partial Public Class ProductPeriod
 
                     If arrGrid(0, iLoop - 1) < strDate Then
                         total -= arrGrid(4, iLoop - 1)
-                        dbl1 = txt0.Text
+                        dbl1 = sqlDB.nz(txt0.Text, 0)
                     Else
 
                         'hack
                         If arrGrid(4, iLoop - 1) > 0 And chkUseQF.Checked = False Then
                             total -= arrGrid(4, iLoop - 1)
                         Else
-                            total -= (arrGrid(2, iLoop - 1) + CDbl(txt2.Text))
+                            total -= (arrGrid(2, iLoop - 1) + CDbl(sqlDB.nz(txt2.Text, 0)))
                         End If
 
                         Try
@@ -115,7 +115,7 @@ Partial Public Class ProductPeriod
 
                         End Try
 
-                        If txt0.Text <> "" And txt0.Text <> "0" And chkUseQF.Checked = False Then dbl1 = txt0.Text Else dbl1 = txt1.Text
+                        If txt0.Text <> "" And txt0.Text <> "0" And chkUseQF.Checked = False Then dbl1 = txt0.Text Else dbl1 = sqlDB.nz(txt1.Text, 0)
 
                     End If
 
@@ -142,10 +142,10 @@ Partial Public Class ProductPeriod
 
                     dt0.Rows(0).Item(arrGrid(0, iLoop - 1)) = lbl1.Text
                     dt0.Rows(1).Item(arrGrid(0, iLoop - 1)) = lbl3.Text
-                    dt0.Rows(2).Item(arrGrid(0, iLoop - 1)) = txt2.Text
+                    dt0.Rows(2).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txt2.Text, 0)
                     dt0.Rows(3).Item(arrGrid(0, iLoop - 1)) = lbl4.Text
-                    dt0.Rows(4).Item(arrGrid(0, iLoop - 1)) = txt1.Text
-                    dt0.Rows(5).Item(arrGrid(0, iLoop - 1)) = txt0.Text
+                    dt0.Rows(4).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txt1.Text, 0)
+                    dt0.Rows(5).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txt0.Text, 0)
                     dt0.Rows(6).Item(arrGrid(0, iLoop - 1)) = arrGrid(7, iLoop - 1)
                     dt0.Rows(7).Item(arrGrid(0, iLoop - 1)) = arrGrid(8, iLoop - 1)
                     dt0.Rows(8).Item(arrGrid(0, iLoop - 1)) = arrGrid(9, iLoop - 1)
@@ -159,25 +159,25 @@ Partial Public Class ProductPeriod
                         'Running BMA
                         txt2 = FindControls("txtBMA" & iLoop + 1)
 
-                        Do While (total > (arrGrid(2, iLoop + cont) + txt2.Text) And cont < INTROWS - y - 1)
-                            total -= (arrGrid(2, iLoop + cont) + txt2.Text)
+                        Do While (total > (arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0)) And cont < INTROWS - y - 1)
+                            total -= (arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0))
                             cont += 1
                             txt2 = FindControls("txtBMA" & iLoop + 1 + cont)
                         Loop
 
-                        If CDbl(arrGrid(2, iLoop + cont) + txt2.Text) = 0 Then
+                        If CDbl(arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0)) = 0 Then
                             cont = "15"
                         Else
                             'added this to prevent negative stocks
-                            cont += (total / CDbl(arrGrid(2, iLoop + cont) + txt2.Text))
+                            cont += (total / CDbl(arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0)))
 
                         End If
 
                     Catch drz As DivideByZeroException
                         cont = "15"
                     Catch idx As IndexOutOfRangeException
-                        If CDbl(arrGrid(2, iLoop + cont - 1) + txtBMA15.Text) > 0 Then
-                            cont += Math.Round(total / CDbl(arrGrid(2, iLoop + cont - 1) + txtBMA15.Text), 2, MidpointRounding.AwayFromZero)
+                        If CDbl(arrGrid(2, iLoop + cont - 1) + sqlDB.nz(txtBMA15.Text, 0)) > 0 Then
+                            cont += Math.Round(total / CDbl(arrGrid(2, iLoop + cont - 1) + sqlDB.nz(txtBMA15.Text, 0)), 2, MidpointRounding.AwayFromZero)
                         Else
                             cont = "15"
                         End If

@@ -136,6 +136,11 @@ Public Class GridTests
             Dim colour As String = If(cover > 3, "Red", If(cover < 2, "Green", "Black"))
             Assert.Matches("id=""\w*_lblMC" & m & """ style=""color:" & colour & ";""", b.Html)
         Next
+        ' a box left blank counts as 0
+        b.Post("btnCalculate", "txtBMA6", "", "txtOrders8", "")
+        For m As Integer = 1 To 15
+            Assert.Equal(closing(m - 1) + If(m >= 6, 20, 0) - If(m >= 8, 40, 0), Val(b.Text("lblClosing" & m)))
+        Next
     End Sub
 
     <Fact>
