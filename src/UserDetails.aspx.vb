@@ -73,6 +73,7 @@ Public Class UserDetails
 
                     Catch ex As Exception
                         Err = ex.Message.Substring(0, ex.Message.IndexOf(".") + 1)
+                        lblMessage.Text = Err
 
                         Exit Sub
                     End Try

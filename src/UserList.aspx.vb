@@ -37,7 +37,7 @@ Public Class UserList
                 Try
                     gvr.Cells(4).Text = sqlDB.sqlDate(gvr.Cells(4).Text, "d MMM yyyy HH:mm")
                 Catch ex As Exception
-                    gvr.Cells(4).Text = DateTime.Now.ToString("d MMM yyyy HH:mm")
+                    ' not a stamp: the cell keeps the stored text
                 End Try
             Next
         End If

@@ -20,7 +20,9 @@ Public Class UserTests
         Assert.Equal(10, Links(b).Length)
         Assert.Equal(10, Regex.Matches(b.Html, Regex.Escape(tag) & " \d\d<").Count)
         Assert.Contains(tag & " 01<", b.Html)
+        Sql("UPDATE mstUser SET dtStamp = 'unknown' WHERE UserID = @p0", User("CORP\UNDATED", "000 Undated", 4))
         b.Open("UserList.aspx")
+        Assert.Matches("000 Undated</a></td><td>[^<]*</td><td>[^<]*</td><td>tests</td><td>unknown</td>", b.Html)
         Assert.Matches("<td>\d{1,2} [A-Z][a-z]{2} \d{4} \d\d:\d\d</td>", b.Html)
         Assert.DoesNotMatch("<td>\d{12}</td>", b.Html)
     End Sub
