@@ -133,9 +133,10 @@ Partial Public Class RepQF
             CustArray(idxCust) = ds.Tables(0).Rows(idxCust)("strCustomerNo")
         Next
         ' After each For loop its counter is one past the last index, so every dimension gets one
-        ' spare slot. With no rows the counter stays 0. Here c is the PeriodArray count from the
-        ' last loop.
-        ReDim arrQF(idxProd, c, idxCust)
+        ' spare slot. With no rows the counter stays 0. Periods are indexed by their place in
+        ' PeriodArrayNew (Calulate and Insert), so that dimension takes its length, not c, the
+        ' PeriodArray count from the last loop: a year earlier may have fewer periods.
+        ReDim arrQF(idxProd, PeriodArrayNew.Length, idxCust)
         ' tmpQFSC is refilled with the same products and periods as ProdArray, and PostCheck
         ' consumes these rows.
         sqlDB.doQueryDS("DELETE FROM tmpQFSC")
@@ -239,6 +240,7 @@ Partial Public Class RepQF
             sqlDB.doQueryDS("DELETE FROM dwfQF WHERE strPeriod = '' OR strProdCode = '' OR strCustomerNo = ''")
             Insert = True
         Catch ex As Exception
+            Message += "||" + ex.Message()
             Insert = False
         End Try
     End Function
@@ -291,6 +293,7 @@ Partial Public Class RepQF
             Next
             PostCheck = True
         Catch ex As Exception
+            Message += "||" + ex.Message()
             PostCheck = False
         End Try
     End Function
@@ -390,7 +393,7 @@ Partial Public Class RepQF
             "ROUND(SUM(stkProductPeriod.dblQF * dwdProduct.intPack * dwdProduct.intSize / 9000), " & DECIMALS & ") AS qf, " & _
             "dwdProduct.strPrincipalFYStart, dwdProduct.strPrincipalFYEnd, dwdProduct.strBrand, dwdProduct.refBrandID " & _
             "FROM dwdProduct, stkProductPeriod " & _
-            "WHERE(mstPeriod >= '" & sqlText(strStartDate) & "') AND (mstPeriod <= '" & sqlText(strEndDate) & "') " & _
+            "WHERE dwdProduct.strProdCode = stkProductPeriod.mstProdCode + 'F' AND (mstPeriod >= '" & sqlText(strStartDate) & "') AND (mstPeriod <= '" & sqlText(strEndDate) & "') " & _
             "GROUP BY stkProductPeriod.mstProdCode + 'F', stkProductPeriod.mstPeriod, dwdProduct.strPrincipalFYStart, dwdProduct.strPrincipalFYEnd, dwdProduct.strBrand, dwdProduct.refBrandID " & _
             "HAVING SUM(stkProductPeriod.dblQF) > 0 AND stkProductPeriod.mstProdCode + 'F' NOT IN(" & tmpProdCode & ") " & _
             "ORDER BY mstProdCodeF, mstPeriod"
