@@ -18,7 +18,7 @@ Public Class ImportList
             str = "<table width='80%' align='center'><tr>"
             Dim ds As DataSet = sqlDB.doQueryDS(db.sql_get_ImportLog())
 
-            Dim InitWidth As Integer = 100 \ (ds.Tables(0).Columns.Count - 3)
+            Dim InitWidth As Integer = 100 \ (ds.Tables(0).Columns.Count - 2)
             For i As Integer = 0 To ds.Tables(0).Columns.Count - 3
                 str &= "<td width='" & InitWidth & "%' class='redBold' align='center'>" & _
                  ds.Tables(0).Columns(i).ColumnName.Substring(3) & "</td>"
@@ -36,9 +36,12 @@ Public Class ImportList
                 Next
                 strTable &= "</tr>"
             Next
+            strTable &= "</table>"
             ds.Clear()
         Catch ex As Exception
             Dim strError As String = "No import logs found!"
+            lblTable.Text = strError
+            Exit Sub
         End Try
         lblTable.Text = str & strTable
     End Sub

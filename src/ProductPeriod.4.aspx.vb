@@ -252,7 +252,7 @@ Partial Public Class ProductPeriod
                 End Select
                 ' Example: opening 100, column 7 = 5, column 8 = 2, column 9 = 0, in 20 and out 30
                 ' give 100 - 5 + 2 + 0 + 20 - 30 = 87.
-                curBal = Math.Round((curBal - arr(7, col) + arr(8, col) + arrGrid(9, col)) + tmrow - mvtout, 3, MidpointRounding.AwayFromZero)
+                curBal = Math.Round((curBal - arr(7, col) + arr(8, col) + arr(9, col)) + tmrow - mvtout, 3, MidpointRounding.AwayFromZero)
 
                 arr(10, col) = curBal
 
