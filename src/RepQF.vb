@@ -354,12 +354,12 @@ Partial Public Class RepQF
 
     ''' <summary>
     ''' The two numbers are formatted with the current culture, so it must use '.' as the decimal
-    ''' separator for the statement to parse. strLastUser comes from the UNAME app setting.
+    ''' separator for the statement to parse. strLastUser comes from the session's UNAME.
     ''' </summary>
     Public Function insert_QF(ByVal strProdCode As String, ByVal strPeriod As String, ByVal strCustomerNo As String, ByVal dblQF9L As Double, ByVal dblPercentage As Double) As String
         Return "INSERT INTO dwfQF (strPeriod, strProdCode, strCustomerNo, dblBudget9l, dblPercentage, strLastUser, dtStamp) " & _
             "VALUES ('" & sqlText(strPeriod) & "', '" & sqlText(strProdCode) & "', '" & sqlText(strCustomerNo) & "', " & dblQF9L & ", " & dblPercentage & ", '" & _
-            HttpContext.Current.Session("UNAME") & "','" & sqlDB.dbDate() & "')"
+            sqlText(HttpContext.Current.Session("UNAME")) & "','" & sqlDB.dbDate() & "')"
     End Function
 
     Public ReadOnly Property Brand_Sales_Totals_by_Period_Union(ByVal strStartDate As String, ByVal strEndDate As String, ByVal refPrincipalID As Integer, ByVal Union As String) As String

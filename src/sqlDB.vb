@@ -208,10 +208,10 @@ Public Class sqlDB
         Return "Select * From mstBrand WHERE BrandID <> " & BrandID & " AND strBrand = '" & CleanString(strBrand) & "'"
     End Function
     Function sql_insert_Brand(ByVal strBrand As String, ByVal intMonths As Integer, ByVal dblVariance As Double, ByVal intBrandManager As Integer, intBrandManager2 As Integer, ByVal blnActive As Integer) As String
-        Return "INSERT INTO mstBrand (strBrand, intLeadMonths, dblVariance, refBrandManagerID, refBrandManager2ID, strLastUser, dtStamp, blnActive) VALUES ('" & CleanString(strBrand) & "', " & intMonths & ", " & dblVariance & ", " & intBrandManager & ", " & intBrandManager2 & ", '" & HttpContext.Current.Session("UNAME") & "','" & dbDate() & "'," & blnActive & " )"
+        Return "INSERT INTO mstBrand (strBrand, intLeadMonths, dblVariance, refBrandManagerID, refBrandManager2ID, strLastUser, dtStamp, blnActive) VALUES ('" & CleanString(strBrand) & "', " & intMonths & ", " & dblVariance & ", " & intBrandManager & ", " & intBrandManager2 & ", '" & CleanString(HttpContext.Current.Session("UNAME")) & "','" & dbDate() & "'," & blnActive & " )"
     End Function
     Function sql_update_Brand(ByVal BrandID As Integer, ByVal strBrand As String, ByVal intLeadMonths As Integer, ByVal dblVariance As Double, ByVal intBrandManager As Integer, intBrandManager2 As Integer, ByVal blnActive As Integer) As String
-        Return "UPDATE mstBrand SET strBrand = '" & CleanString(strBrand) & "', intLeadMonths = " & intLeadMonths & ", dblVariance = " & dblVariance & ", refBrandManagerID = " & intBrandManager & ", refBrandManager2ID = " & intBrandManager2 & ", blnActive = " & blnActive & ", strLastUser = '" & HttpContext.Current.Session("UNAME") & "', dtStamp = '" & dbDate() & "' WHERE BrandID = " & BrandID
+        Return "UPDATE mstBrand SET strBrand = '" & CleanString(strBrand) & "', intLeadMonths = " & intLeadMonths & ", dblVariance = " & dblVariance & ", refBrandManagerID = " & intBrandManager & ", refBrandManager2ID = " & intBrandManager2 & ", blnActive = " & blnActive & ", strLastUser = '" & CleanString(HttpContext.Current.Session("UNAME")) & "', dtStamp = '" & dbDate() & "' WHERE BrandID = " & BrandID
     End Function
 
 #End Region
@@ -227,16 +227,16 @@ Public Class sqlDB
         Return "Select * From mstUser WHERE UserID <> " & UserID & " AND strDomainLogin = '" & CleanString(strDomainLogin) & "'"
     End Function
     Function sql_insert_Users(ByVal strUserName As String, ByVal strDomainLogin As String, ByVal intType As Integer) As String
-        Return "INSERT INTO mstUser (strUserName, strDomainLogin, refUserGroupID, strLastUser, dtStamp) VALUES ('" & CleanString(strUserName) & "', '" & CleanString(strDomainLogin) & "', " & intType & ", '" & HttpContext.Current.Session("UNAME") & "', '" & dbDate() & "')"
+        Return "INSERT INTO mstUser (strUserName, strDomainLogin, refUserGroupID, strLastUser, dtStamp) VALUES ('" & CleanString(strUserName) & "', '" & CleanString(strDomainLogin) & "', " & intType & ", '" & CleanString(HttpContext.Current.Session("UNAME")) & "', '" & dbDate() & "')"
     End Function
     Function sql_insert_Users_OLD_WITH_PASSWORD(ByVal strUserName As String, ByVal strDomainLogin As String, ByVal strPassword As String, ByVal intType As Integer) As String
-        Return "INSERT INTO mstUser (strUserName, strDomainLogin, strPassword, refUserGroupID, strLastUser, dtStamp) VALUES ('" & CleanString(strUserName) & "', '" & CleanString(strDomainLogin) & "', '" & CleanString(strPassword) & "', " & intType & ", '" & HttpContext.Current.Session("UNAME") & "', '" & dbDate() & "')"
+        Return "INSERT INTO mstUser (strUserName, strDomainLogin, strPassword, refUserGroupID, strLastUser, dtStamp) VALUES ('" & CleanString(strUserName) & "', '" & CleanString(strDomainLogin) & "', '" & CleanString(strPassword) & "', " & intType & ", '" & CleanString(HttpContext.Current.Session("UNAME")) & "', '" & dbDate() & "')"
     End Function
     Function sql_update_Users(ByVal UserID As Integer, ByVal strUserName As String, ByVal strDomainLogin As String, ByVal intType As Integer) As String
-        Return "UPDATE mstUser SET strUserName = '" & CleanString(strUserName) & "', strDomainLogin = '" & CleanString(strDomainLogin) & "', refUserGroupID = " & intType & ", dtStamp = '" & dbDate() & "', strLastUser = '" & HttpContext.Current.Session("UNAME") & "' WHERE UserID = " & UserID
+        Return "UPDATE mstUser SET strUserName = '" & CleanString(strUserName) & "', strDomainLogin = '" & CleanString(strDomainLogin) & "', refUserGroupID = " & intType & ", dtStamp = '" & dbDate() & "', strLastUser = '" & CleanString(HttpContext.Current.Session("UNAME")) & "' WHERE UserID = " & UserID
     End Function
     Function sql_update_Users_OLD_WITH_PASSWORD(ByVal UserID As Integer, ByVal strUserName As String, ByVal strDomainLogin As String, ByVal strPassword As String, ByVal intType As Integer) As String
-        Return "UPDATE mstUser SET strUserName = '" & CleanString(strUserName) & "', strDomainLogin = '" & CleanString(strDomainLogin) & "', strPassword = '" & CleanString(strPassword) & "', refUserGroupID = " & intType & ", dtStamp = '" & dbDate() & "', strLastUser = '" & HttpContext.Current.Session("UNAME") & "' WHERE UserID = " & UserID
+        Return "UPDATE mstUser SET strUserName = '" & CleanString(strUserName) & "', strDomainLogin = '" & CleanString(strDomainLogin) & "', strPassword = '" & CleanString(strPassword) & "', refUserGroupID = " & intType & ", dtStamp = '" & dbDate() & "', strLastUser = '" & CleanString(HttpContext.Current.Session("UNAME")) & "' WHERE UserID = " & UserID
     End Function
     Public Function sql_get_UserType(ByVal strUser As String) As String
         Return "Select * From mstUser WHERE strUserName = '" & CleanString(strUser) & "'"
@@ -272,13 +272,13 @@ Public Class sqlDB
     Function sql_Update_PP(ByVal strProdCode As String, ByVal strPeriod As String, ByVal dblBMA As Double, ByVal dblOrders As Double, Optional strEdit As String = "")
         If strEdit.Length = 0 Then
             If HttpContext.Current.Session("UGROUP").ToLower.Contains("brand") Then
-                strEdit = "dblBMA = " & dblBMA & ", strLastUser = '" & HttpContext.Current.Session("UNAME") & "', dtStamp = '" & dbDate() & "'"
+                strEdit = "dblBMA = " & dblBMA & ", strLastUser = '" & CleanString(HttpContext.Current.Session("UNAME")) & "', dtStamp = '" & dbDate() & "'"
             End If
             If HttpContext.Current.Session("UGROUP").ToLower.Contains("shipping") Or HttpContext.Current.Session("UGROUP").ToLower.Contains("order") Then
-                strEdit = "dblOrders = " & dblOrders & ", strLastUserSM = '" & HttpContext.Current.Session("UNAME") & "', dtStampSM = '" & dbDate() & "'"
+                strEdit = "dblOrders = " & dblOrders & ", strLastUserSM = '" & CleanString(HttpContext.Current.Session("UNAME")) & "', dtStampSM = '" & dbDate() & "'"
             End If
             If HttpContext.Current.Session("UGROUP").ToLower.Contains("admin") Then
-                strEdit = "dblBMA = " & dblBMA & ", strLastUser = '" & HttpContext.Current.Session("UNAME") & "', dtStamp = '" & dbDate() & "', dblOrders = " & dblOrders & ", strLastUserSM = '" & HttpContext.Current.Session("UNAME") & "', dtStampSM = '" & dbDate() & "'"
+                strEdit = "dblBMA = " & dblBMA & ", strLastUser = '" & CleanString(HttpContext.Current.Session("UNAME")) & "', dtStamp = '" & dbDate() & "', dblOrders = " & dblOrders & ", strLastUserSM = '" & CleanString(HttpContext.Current.Session("UNAME")) & "', dtStampSM = '" & dbDate() & "'"
             End If
         End If
         Return "UPDATE stkProductPeriod SET " & strEdit & " WHERE (mstPeriod = '" & strPeriod & "') AND (mstProdCode='" & strProdCode & "')"
@@ -329,10 +329,10 @@ Public Class sqlDB
         Return "SELECT mstBrand.strBrand, mstPrincipal.strPrincipal, mstBrandManager.strBrandManager, mstBrandManager.strEmail, mstProduct.strLongProdDesc, mstProduct.intPack, 0 AS dblMC1, 0 AS dblMC2, 0 AS dblMC3, 0 AS dblMC4, 0 AS dblMC5, 0 AS dblMC6, 0 AS dblMC7, 0 AS dblMC8, 0 AS dblMC9, 0 AS dblMC10, 0 AS dblMC11, 0 AS dblMC12 FROM mstProduct INNER JOIN ((mstBrand INNER JOIN mstPrincipal ON mstBrand.refPrincipalID = mstPrincipal.PrincipalID) INNER JOIN mstBrandManager ON mstBrand.refBrandManagerID = mstBrandManager.BrandManagerID) ON mstProduct.refBrandID = mstBrand.BrandID WHERE (mstProduct.strProdCode Like '%F%') AND (mstProduct.blnActive=1) AND (mstBrand.blnActive=1) " & str
     End Function
     Function sql_insert_confirmBM(ByVal strProdCode As String, ByVal strPeriod As String, ByVal dbl1 As Double, ByVal dbl2 As Double, ByVal dbl3 As Double, ByVal dbl4 As Double, ByVal dbl5 As Double, ByVal dbl6 As Double, ByVal dbl7 As Double, ByVal dbl8 As Double, ByVal dbl9 As Double, ByVal dbl10 As Double, ByVal dbl11 As Double, ByVal dbl12 As Double) As String
-        Return "INSERT INTO stkConfirm ( mstProdCode, mstPeriod, dbl1, dbl2, dbl3, dbl4, dbl5, dbl6, dbl7, dbl8, dbl9, dbl10, dbl11, dbl12, strLastUser, dtStamp ) VALUES('" & strProdCode & "', '" & strPeriod & "', " & dbl1 & ", " & dbl2 & ", " & dbl3 & ", " & dbl4 & ", " & dbl5 & ", " & dbl6 & ", " & dbl7 & ", " & dbl8 & ", " & dbl9 & ", " & dbl10 & ", " & dbl11 & ", " & dbl12 & ",  '" & HttpContext.Current.Session("UNAME") & "', '" & dbDate() & "')"
+        Return "INSERT INTO stkConfirm ( mstProdCode, mstPeriod, dbl1, dbl2, dbl3, dbl4, dbl5, dbl6, dbl7, dbl8, dbl9, dbl10, dbl11, dbl12, strLastUser, dtStamp ) VALUES('" & strProdCode & "', '" & strPeriod & "', " & dbl1 & ", " & dbl2 & ", " & dbl3 & ", " & dbl4 & ", " & dbl5 & ", " & dbl6 & ", " & dbl7 & ", " & dbl8 & ", " & dbl9 & ", " & dbl10 & ", " & dbl11 & ", " & dbl12 & ",  '" & CleanString(HttpContext.Current.Session("UNAME")) & "', '" & dbDate() & "')"
     End Function
     Function sql_insert_confirmSM(ByVal strProdCode As String, ByVal strPeriod As String, ByVal dbl1 As Double, ByVal dbl2 As Double, ByVal dbl3 As Double, ByVal dbl4 As Double, ByVal dbl5 As Double, ByVal dbl6 As Double, ByVal dbl7 As Double, ByVal dbl8 As Double, ByVal dbl9 As Double, ByVal dbl10 As Double, ByVal dbl11 As Double, ByVal dbl12 As Double) As String
-        Return "INSERT INTO stkConfirmSM( mstProdCode, mstPeriod, dbl1, dbl2, dbl3, dbl4, dbl5, dbl6, dbl7, dbl8, dbl9, dbl10, dbl11, dbl12, strLastUser, dtStamp ) VALUES('" & strProdCode & "', '" & strPeriod & "', " & dbl1 & ", " & dbl2 & ", " & dbl3 & ", " & dbl4 & ", " & dbl5 & ", " & dbl6 & ", " & dbl7 & ", " & dbl8 & ", " & dbl9 & ", " & dbl10 & ", " & dbl11 & ", " & dbl12 & ",  '" & HttpContext.Current.Session("UNAME") & "', '" & dbDate() & "')"
+        Return "INSERT INTO stkConfirmSM( mstProdCode, mstPeriod, dbl1, dbl2, dbl3, dbl4, dbl5, dbl6, dbl7, dbl8, dbl9, dbl10, dbl11, dbl12, strLastUser, dtStamp ) VALUES('" & strProdCode & "', '" & strPeriod & "', " & dbl1 & ", " & dbl2 & ", " & dbl3 & ", " & dbl4 & ", " & dbl5 & ", " & dbl6 & ", " & dbl7 & ", " & dbl8 & ", " & dbl9 & ", " & dbl10 & ", " & dbl11 & ", " & dbl12 & ",  '" & CleanString(HttpContext.Current.Session("UNAME")) & "', '" & dbDate() & "')"
     End Function
 
 #End Region
@@ -341,10 +341,10 @@ Public Class sqlDB
         Return "SELECT * From stkImportLog ORDER BY mstPeriod DESC"
     End Function
     Function sql_Insert_ImportLog(ByVal pPeriod As String) As String
-        Return "INSERT INTO stkImportLog (mstPeriod, strLastUser, dtStamp) VALUES ('" & pPeriod & "', '" & HttpContext.Current.Session("UNAME") & "', '" & dbDate() & "') "
+        Return "INSERT INTO stkImportLog (mstPeriod, strLastUser, dtStamp) VALUES ('" & pPeriod & "', '" & CleanString(HttpContext.Current.Session("UNAME")) & "', '" & dbDate() & "') "
     End Function
     Function sql_Update_ImportLog(ByVal pPeriod As String, ByVal pCol As String) As String
-        Return "UPDATE stkImportLog SET " & pCol & " = 1, strLastUser='" & HttpContext.Current.Session("UNAME") & "', dtStamp='" & dbDate() & "' WHERE mstPeriod = '" & pPeriod & "' "
+        Return "UPDATE stkImportLog SET " & pCol & " = 1, strLastUser='" & CleanString(HttpContext.Current.Session("UNAME")) & "', dtStamp='" & dbDate() & "' WHERE mstPeriod = '" & pPeriod & "' "
     End Function
 #End Region
 #Region "Cognos"

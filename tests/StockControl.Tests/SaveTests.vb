@@ -32,9 +32,9 @@ Public Class SaveTests
         Assert.Equal(closing15 - 50, Stored(15)("dblClosing"))
         Assert.Equal(Stored(6)("dblClosing"), Stored(7)("dblOpening"))
 
-        User("CORP\SHIPPING", "Shipping One", 3)
+        User("CORP\SHIPPING", "Shipping O'Neill", 3)
         Dim b As Browser = Load("CORP\SHIPPING", "shipping").Post("btnSave", "txtOrders7", "90")
-        Assert.Equal({70.0, 90.0, "Shipping One", "Brand Manager One"}, {Stored(7 - 1)("dblBMA"), Stored(7)("dblOrders"), Stored(7)("strLastUserSM"), Stored(6)("strLastUser")})
+        Assert.Equal({70.0, 90.0, "Shipping O'Neill", "Brand Manager One"}, {Stored(7 - 1)("dblBMA"), Stored(7)("dblOrders"), Stored(7)("strLastUserSM"), Stored(6)("strLastUser")})
         Assert.Equal(closing15, Stored(15)("dblClosing"))
         Assert.Equal("90", b.Text("txtOrders7"))
 
