@@ -22,8 +22,8 @@ Public Class sqlDB
             Return d
         End If
 
-        If v.GetType() Is "String" Or v.GetType.Name = "String" Or v.GetType.FullName = "System.String" Then
-            If Trim(v) = String.Empty Or Trim(v) = "" Then
+        If TypeOf v Is String Then
+            If Trim(v) = "" Then
                 Return d
             Else
                 Return v
@@ -67,11 +67,7 @@ Public Class sqlDB
     Public Shared Function getRow(ByVal strSQL As String) As DataRow
         Dim dsT As New SqlDataAdapter(strSQL, conn)
         Dim dsDS As New DataSet
-        Try
-            dsT.Fill(dsDS)
-        Catch ex As Exception
-            Throw
-        End Try
+        dsT.Fill(dsDS)
         Return dsDS.Tables(0).Rows(0)
     End Function
 
@@ -86,32 +82,24 @@ Public Class sqlDB
     Public Shared Function LastID(ByVal id As String, ByVal strTable As String) As Integer
         Dim dsT As New SqlDataAdapter("SELECT MAX(" & id & ") FROM " & strTable, conn)
         Dim dsDS As New DataSet
-        Try
-            dsT.Fill(dsDS)
-        Catch ex As Exception
-            Throw
-        End Try
+        dsT.Fill(dsDS)
         Return nz(dsDS.Tables(0).Rows(0).Item(0), 0)
     End Function
 
     Public Shared Function dbDate() As String
-        Dim strTemp As String
-        strTemp = Date.Now.ToString("yyyyMMddHHmm")
-        dbDate = strTemp
+        Return Date.Now.ToString("yyyyMMddHHmm")
     End Function
 
     Public Shared Function dbDate(ByVal strDate As String) As String
         If strDate = "" Then dbDate = dbDate() : Exit Function
         Dim sSplit As String() = strDate.Split("-")
-        strDate = sSplit(2) & sSplit(1) & sSplit(0).Substring(0, 2)
-        dbDate = strDate
+        Return sSplit(2) & sSplit(1) & sSplit(0).Substring(0, 2)
     End Function
 
     Public Shared Function dbDate(ByVal strDate As String, ByVal separator As String) As String
         If strDate = "" Then dbDate = dbDate() : Exit Function
         Dim sSplit As String() = strDate.Split(separator)
-        strDate = sSplit(2) & sSplit(1) & sSplit(0)
-        dbDate = strDate
+        Return sSplit(2) & sSplit(1) & sSplit(0)
     End Function
 
     Public Shared Function sqlDate() As String
@@ -132,15 +120,12 @@ Public Class sqlDB
         Return dt.ToString(format)
     End Function
     Public Shared Function appDate() As String
-        Dim strTemp As String
-        strTemp = Date.Now.ToString("d MMM yyyy HH:mm")
-        appDate = strTemp
+        Return Date.Now.ToString("d MMM yyyy HH:mm")
     End Function
     Public Shared Function appDate(ByVal strDate As String) As String
         If strDate = "" Then Return appDate()
         Dim dt As New Date(strDate.Substring(0, 4), strDate.Substring(4, 2), strDate.Substring(6, 2), nz(strDate.Substring(8, 2), 1), nz(strDate.Substring(10, 2), 1), 1)
-        strDate = dt.ToString("d MMM yyyy HH:mm")
-        appDate = strDate
+        Return dt.ToString("d MMM yyyy HH:mm")
     End Function
     Public Shared Function appDate(ByVal strDate As String, ByVal separator As String) As String
         If strDate = "" Then appDate = appDate() : Exit Function
