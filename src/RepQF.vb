@@ -14,8 +14,8 @@ Partial Public Class RepQF
     Public StartDate, EndDate, Message As String
     Public sqlBrandTotal, sqlCustomerBrandTotal As String
     ''' <summary>
-    ''' DECIMALS is spliced into the SQL ROUND calls and the QF rounding in Insert, so changing it
-    ''' changes stored precision in both.
+    ''' DECIMALS is spliced into the SQL ROUND calls and the rounding in Insert and PostCheck, so
+    ''' changing it changes stored precision in all of them.
     ''' </summary>
     Private Const DECIMALS = 8
     'responsible for Building the main array (instancing)
@@ -212,7 +212,7 @@ Partial Public Class RepQF
     End Function
 
     Private Function Insert() As Boolean
-        Dim qfRep As Rep, p As Integer, prod, period, cust, idxProd, idxCust As String
+        Dim qfRep As Rep, p, idxProd, idxCust As Integer, prod, period, cust As String
         Try
             With Me
                 ' Rep is a structure, so unset cells read as zero and the zero test writes only
@@ -250,8 +250,7 @@ Partial Public Class RepQF
     ''' dblSales9L) must be set first. The Brand_ properties below return those columns.
     ''' </summary>
     Private Function PostCheck() As Boolean
-        Dim ix, iy, perc, sales, totalSales, qf, qfTotal As Double, errors, prod, brand, period, customer As String
-        Dim dsTotal As DataSet, drP As DataRow, drNew As DataRow
+        Dim ix, iy As Integer, perc, qf As Double
         Dim brandID(28) As Integer
         Dim brandSales(28) As DataRow
         Dim customerSales() As DataRow
@@ -271,7 +270,7 @@ Partial Public Class RepQF
             ' Converts QF to the dbl9l scale, for example 10 × 12 × 750 / 9000 = 10. Rows with no
             ' matching mstProduct code are not distributed and stay in tmpQFSC.
             ds = sqlDB.doQueryDS("SELECT tmpQFSC.strProdCodeF, tmpQFSC.strPeriod, mstProduct.refBrandID, " & _
-                                    "ROUND(tmpQFSC.dblQF * mstProduct.intPack * mstProduct.intSize / 9000, 8) AS qf " & _
+                                    "ROUND(tmpQFSC.dblQF * mstProduct.intPack * mstProduct.intSize / 9000, " & DECIMALS & ") AS qf " & _
                                     "FROM tmpQFSC INNER JOIN mstProduct ON tmpQFSC.strProdCodeF = mstProduct.strProdCode")
             For Each dr In ds.Tables(0).Rows
                 ' A brand missing from sqlBrandTotal gives -1 here, so the brandSales lookup
@@ -281,9 +280,9 @@ Partial Public Class RepQF
                     If customerSales(iy)("BrandID") = dr("refBrandID") Then
                         ' A customer's share is its brand sales over the brand total. For example,
                         ' 30 of 120 gives 0.25, so a product QF of 8 puts 2 on that customer.
-                        perc = Math.Round(customerSales(iy)("dblSales9L") / brandSales(ix)("dblSales9L"), 8, MidpointRounding.AwayFromZero)
-                        qf = Math.Round(perc * dr("qf"), 8, MidpointRounding.AwayFromZero)
-                        sqlDB.doQueryDS(insert_QF(dr("strProdCodeF"), dr("strPeriod"), customerSales(iy)("strCustomerNo"), Math.Round(qf, 8, MidpointRounding.AwayFromZero), Math.Round(perc, 10, MidpointRounding.AwayFromZero)))
+                        perc = Math.Round(customerSales(iy)("dblSales9L") / brandSales(ix)("dblSales9L"), DECIMALS, MidpointRounding.AwayFromZero)
+                        qf = Math.Round(perc * dr("qf"), DECIMALS, MidpointRounding.AwayFromZero)
+                        sqlDB.doQueryDS(insert_QF(dr("strProdCodeF"), dr("strPeriod"), customerSales(iy)("strCustomerNo"), Math.Round(qf, DECIMALS, MidpointRounding.AwayFromZero), Math.Round(perc, 10, MidpointRounding.AwayFromZero)))
                     End If
                 Next
                 ' Deleting the handled row means a rerun after a failure only distributes rows not
@@ -325,9 +324,8 @@ Partial Public Class RepQF
 
     Public ReadOnly Property Cust_Sales_Totals_by_Period_Union(ByVal strStartDate As String, ByVal strEndDate As String, ByVal refPrincipalID As Integer, ByVal Union As String) As String
         Get
-            ' This query rounds with a literal 8, which equals DECIMALS.
             Return Union & "SELECT LEFT(mstProduct.strProdCode, 5) + 'F' AS strProdCodeF, mstCustomer.strCustomerNo, mstProduct.strProductDesc, " & _
-                "ROUND(SUM(dwfSales.dbl9l), 8) AS dblSales9L " & _
+                "ROUND(SUM(dwfSales.dbl9l), " & DECIMALS & ") AS dblSales9L " & _
                 "FROM mstCustomer INNER JOIN dwfSales INNER JOIN mstProduct INNER JOIN mstBrand ON mstProduct.refBrandID = mstBrand.BrandID " & _
                 "ON dwfSales.refProdCode = mstProduct.strProdCode ON mstCustomer.strCustomerNo = dwfSales.refCustomerNo " & _
                 "INNER JOIN mstBranch ON mstCustomer.refBranchID = mstBranch.BranchID " & _
