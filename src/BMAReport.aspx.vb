@@ -11,13 +11,10 @@ Public Class BMAReport
         Session("strPage") = "Variance Report"
         strDate = DateTime.Now.ToString("yyyyMM")
         strPeriod = ddlPeriod.SelectedValue
-        If Page.IsPostBack Then
-        End If
     End Sub
 
     Protected Sub btnView_Click(sender As Object, e As EventArgs) Handles btnView.Click
         Dim currProdRow, monthRow As DataRow
-        Dim monthCount As Integer
         Dim isFiltered As Boolean
         Dim idx1, idx2 As Integer
         Dim monthDS As DataSet
@@ -34,10 +31,7 @@ Public Class BMAReport
         If ddlBM.SelectedIndex > 0 Then sdsReport.FilterExpression &= "strUserName = '" & ddlBM.SelectedValue.Replace("'", "''") & "' AND "
         If ddlBrand.SelectedIndex > 0 Then sdsReport.FilterExpression &= "BrandID = " & Val(ddlBrand.SelectedValue) & " AND "
 
-        Dim year As String = ddlPeriod.SelectedValue.Substring(0, 4)
         Dim month As String = ddlPeriod.SelectedValue.Substring(4, 2)
-        'yyyymm prior to updating, start with initial month
-        Dim startMonth As String = CInt(strPeriod)
         'January: the twelve months end in December of the same year
         If CInt(month) = 1 Then
             monthEndDate = CInt(strPeriod) + 11
@@ -45,14 +39,14 @@ Public Class BMAReport
             monthEndDate = CInt(strPeriod) + 99
         End If
 
-        sqlTemp = sdsReport.SelectCommand.ToString
+        sqlTemp = sdsReport.SelectCommand
         idx1 = sqlTemp.IndexOf("WHERE")
         sqlTemp = sqlTemp.Substring(0, idx1 + 6) & sdsReport.FilterExpression & sqlTemp.Substring(idx1 + 5)
         dt = sqlDB.doQueryDS(sqlTemp).Tables(0)
 
         'get list of months
         idx1 = 0
-        monthDS = sqlDB.doQueryDS(db.sql_get_Period("", startMonth, monthEndDate))
+        monthDS = sqlDB.doQueryDS(db.sql_get_Period("", strPeriod, monthEndDate))
         For Each monthRow In monthDS.Tables(0).Rows
             Try
                 idx1 += 1
@@ -70,11 +64,10 @@ Public Class BMAReport
             dt.Rows(idx1)("#") = idx2
 
             isFiltered = False
-            monthDS = sqlDB.doQueryDS(db.sql_get_PP(currProdRow("Code"), startMonth, monthEndDate))
+            monthDS = sqlDB.doQueryDS(db.sql_get_PP(currProdRow("Code"), strPeriod, monthEndDate))
             For Each monthRow In monthDS.Tables(0).Rows
                 reportMonthQty = Math.Round(sqlDB.nz(monthRow("dblMonths"), 0.0), 2, MidpointRounding.AwayFromZero)
-                monthCount = ProductPeriod.monthDiff(monthRow("mstPeriod"), strPeriod) + 1
-                dt.Rows(idx1)(sqlDB.sqlDate(monthRow("mstPeriod") & "010101", "MMM yyyy").ToString) = reportMonthQty
+                dt.Rows(idx1)(sqlDB.sqlDate(monthRow("mstPeriod") & "010101", "MMM yyyy")) = reportMonthQty
                 If reportMonthQty > targetVariance + 0.5 Or reportMonthQty < targetVariance - 0.5 Then
                     isFiltered = True
                 End If
