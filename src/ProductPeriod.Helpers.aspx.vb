@@ -54,7 +54,6 @@ Partial Public Class ProductPeriod
             strROW += "<td class='" & s & "'>&nbsp;</td>"
         Next
         strROW += "</tr>"
-        strROW = strROW
         Return strROW
     End Function
 #End Region

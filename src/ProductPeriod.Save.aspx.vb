@@ -11,7 +11,7 @@ Partial Public Class ProductPeriod
         Dim arrPrev(15, INTROWS - 1) As Object
         Dim arrNew(15, INTROWS - 1) As Object
         Dim ds As DataSet
-        Dim intCol, intRow, intPreCol, intPreRow As Integer
+        Dim intCol, intRow, intPreCol As Integer
         Dim ctrl As Object
         Dim strCtrl As String
 
@@ -72,16 +72,11 @@ Partial Public Class ProductPeriod
         arrNew = reTotalArr(arrNew)
 
         Try
-            For intPreCol = 01 To 10
+            For intPreCol = 1 To 10
                 For intRow = 0 To 14
                     Try
                         ' A control name is the column prefix plus the 1-based column number.
                         strCtrl = strColumn(intPreCol) & intRow + 1
-                        If strCtrl.Contains("txt") Then
-                            ctrl = New TextBox
-                        Else
-                            ctrl = New Label
-                        End If
                         ctrl = FindControls(strCtrl)
 
                         Try
@@ -120,7 +115,7 @@ Partial Public Class ProductPeriod
                 Exit Function
             Else
                 ' Only grid columns 3 to 14 are written here.
-                For intRow = 3 To 15 - 1
+                For intRow = 3 To INTROWS - 1
                     'CHECK THE NUMBERS ROUND CORRECTLY
                     If Math.Truncate(arrNew(3, intRow)) <> Math.Truncate(arrGrid(3, intRow)) _
                        Or Math.Truncate(arrNew(5, intRow)) <> Math.Truncate(arrGrid(5, intRow)) Then

@@ -8,20 +8,19 @@ Partial Public Class ProductPeriod
     Inherits System.Web.UI.Page
 
     Sub reTotal(ByVal obj As TextBox, ByVal x As Integer, ByVal y As Integer)
-        Dim lbl1 As Label
-        Dim lbl2 As Label
-        Dim lbl5 As Label
-        Dim lbl4 As Label
-        Dim lbl3 As Label
-        Dim txt1 As TextBox
-        Dim txt0 As TextBox
-        Dim txt2 As TextBox
+        Dim lblOpening As Label
+        Dim lblClosing As Label
+        Dim lblMonths As Label
+        Dim lblActual As Label
+        Dim lblQF As Label
+        Dim txtOrders As TextBox
+        Dim txtReceipts As TextBox
+        Dim txtBMA As TextBox
         Dim ctl As String
         Dim iLoop As Integer
-        Dim dbl1, cont, total, total0, dbl2 As Double
+        Dim dblIn, cont, total As Double
         Dim dr As DataRow
         Dim dt0 As New DataTable("ExportPivot")
-        total0 = 0
 
 
         dt0.Columns.Add("Headings")
@@ -65,167 +64,164 @@ Partial Public Class ProductPeriod
 
             For iLoop = y To INTROWS
                 Try
-                    lbl3 = FindControls(strColumn(2) & iLoop) 'forecast label
-                    txt2 = FindControls(strColumn(3) & iLoop) 'LS textbox
-                    lbl4 = FindControls(strColumn(4) & iLoop) 'AC label
-                    txt1 = FindControls(strColumn(5) & iLoop) 'QF textbox
-                    txt0 = FindControls(strColumn(6) & iLoop) 'EX textbox
+                    lblQF = FindControls(strColumn(2) & iLoop)
+                    txtBMA = FindControls(strColumn(3) & iLoop)
+                    lblActual = FindControls(strColumn(4) & iLoop)
+                    txtOrders = FindControls(strColumn(5) & iLoop)
+                    txtReceipts = FindControls(strColumn(6) & iLoop)
 
                     ctl = strColumn(1) & iLoop
-                    lbl1 = FindControls(ctl) 'opening label
+                    lblOpening = FindControls(ctl)
 
                     'first test is for additional rows
                     If arrAdditional(0, iLoop - 1) > 0 Then
-                        lbl1.Text = arrAdditional(0, iLoop - 1)
-                        lbl1.ForeColor = Color.DarkViolet
+                        lblOpening.Text = arrAdditional(0, iLoop - 1)
+                        lblOpening.ForeColor = Color.DarkViolet
                     End If
 
                     'get opening qty
-                    total = sqlDB.nz(lbl1.Text, 0)
+                    total = sqlDB.nz(lblOpening.Text, 0)
 
                     If arrGrid(0, iLoop - 1) < strDate Then
                         total -= arrGrid(4, iLoop - 1)
-                        dbl1 = sqlDB.nz(txt0.Text, 0)
+                        dblIn = sqlDB.nz(txtReceipts.Text, 0)
                     Else
 
                         'hack
                         If arrGrid(4, iLoop - 1) > 0 And chkUseQF.Checked = False Then
                             total -= arrGrid(4, iLoop - 1)
                         Else
-                            total -= (arrGrid(2, iLoop - 1) + CDbl(sqlDB.nz(txt2.Text, 0)))
+                            total -= (arrGrid(2, iLoop - 1) + CDbl(sqlDB.nz(txtBMA.Text, 0)))
                         End If
 
                         Try
                             If arrGrid(0, iLoop - 1) = strDate Then
                                 If chkUseQF.Checked = False Then
-                                    lbl4.Font.Underline = True
-                                    txt0.Font.Underline = True
-                                    lbl3.Font.Underline = False
-                                    txt2.Font.Underline = False
-                                    txt1.Font.Underline = False
+                                    lblActual.Font.Underline = True
+                                    txtReceipts.Font.Underline = True
+                                    lblQF.Font.Underline = False
+                                    txtBMA.Font.Underline = False
+                                    txtOrders.Font.Underline = False
                                 Else
-                                    lbl4.Font.Underline = False
-                                    txt0.Font.Underline = False
-                                    lbl3.Font.Underline = True
-                                    txt2.Font.Underline = True
-                                    txt1.Font.Underline = True
+                                    lblActual.Font.Underline = False
+                                    txtReceipts.Font.Underline = False
+                                    lblQF.Font.Underline = True
+                                    txtBMA.Font.Underline = True
+                                    txtOrders.Font.Underline = True
                                 End If
                             End If
                         Catch ex As Exception
 
                         End Try
 
-                        If txt0.Text <> "" And txt0.Text <> "0" And chkUseQF.Checked = False Then dbl1 = txt0.Text Else dbl1 = sqlDB.nz(txt1.Text, 0)
+                        If txtReceipts.Text <> "" And txtReceipts.Text <> "0" And chkUseQF.Checked = False Then dblIn = txtReceipts.Text Else dblIn = sqlDB.nz(txtOrders.Text, 0)
 
                     End If
 
                     If chkUseQF.Checked = True And arrGrid(0, iLoop - 1) = strDate Then
-                        total += dbl1
+                        total += dblIn
                     Else
-                        total += (dbl1 - arrGrid(7, iLoop - 1) + arrGrid(8, iLoop - 1) + arrGrid(9, iLoop - 1))
+                        total += (dblIn - arrGrid(7, iLoop - 1) + arrGrid(8, iLoop - 1) + arrGrid(9, iLoop - 1))
 
                     End If
 
 
                     ctl = strColumn(10) & iLoop
-                    lbl2 = FindControls(ctl) 'closing
+                    lblClosing = FindControls(ctl)
 
                     If chkDecimals.Checked = False Then
-                        lbl2.Text = Math.Truncate(total)
+                        lblClosing.Text = Math.Truncate(total)
                         arrDec(10, iLoop - 1) += Math.Round(total - Math.Truncate(total))
                     Else
-                        lbl2.Text = Math.Round(total, 3, MidpointRounding.AwayFromZero)
+                        lblClosing.Text = Math.Round(total, 3, MidpointRounding.AwayFromZero)
 
                     End If
 
                     dt0.Columns.Add(arrGrid(0, iLoop - 1), Type.GetType("System.Double"))
 
-                    dt0.Rows(0).Item(arrGrid(0, iLoop - 1)) = lbl1.Text
-                    dt0.Rows(1).Item(arrGrid(0, iLoop - 1)) = lbl3.Text
-                    dt0.Rows(2).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txt2.Text, 0)
-                    dt0.Rows(3).Item(arrGrid(0, iLoop - 1)) = lbl4.Text
-                    dt0.Rows(4).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txt1.Text, 0)
-                    dt0.Rows(5).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txt0.Text, 0)
+                    dt0.Rows(0).Item(arrGrid(0, iLoop - 1)) = lblOpening.Text
+                    dt0.Rows(1).Item(arrGrid(0, iLoop - 1)) = lblQF.Text
+                    dt0.Rows(2).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txtBMA.Text, 0)
+                    dt0.Rows(3).Item(arrGrid(0, iLoop - 1)) = lblActual.Text
+                    dt0.Rows(4).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txtOrders.Text, 0)
+                    dt0.Rows(5).Item(arrGrid(0, iLoop - 1)) = sqlDB.nz(txtReceipts.Text, 0)
                     dt0.Rows(6).Item(arrGrid(0, iLoop - 1)) = arrGrid(7, iLoop - 1)
                     dt0.Rows(7).Item(arrGrid(0, iLoop - 1)) = arrGrid(8, iLoop - 1)
                     dt0.Rows(8).Item(arrGrid(0, iLoop - 1)) = arrGrid(9, iLoop - 1)
-                    dt0.Rows(9).Item(arrGrid(0, iLoop - 1)) = lbl2.Text
+                    dt0.Rows(9).Item(arrGrid(0, iLoop - 1)) = lblClosing.Text
 
                     Try
 
                         ctl = strColumn(11) & iLoop
-                        lbl5 = FindControls(ctl) 'BMA
+                        lblMonths = FindControls(ctl)
 
                         'Running BMA
-                        txt2 = FindControls("txtBMA" & iLoop + 1)
+                        txtBMA = FindControls("txtBMA" & iLoop + 1)
 
-                        Do While (total > (arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0)) And cont < INTROWS - y - 1)
-                            total -= (arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0))
+                        Do While (total > (arrGrid(2, iLoop + cont) + sqlDB.nz(txtBMA.Text, 0)) And cont < INTROWS - y - 1)
+                            total -= (arrGrid(2, iLoop + cont) + sqlDB.nz(txtBMA.Text, 0))
                             cont += 1
-                            txt2 = FindControls("txtBMA" & iLoop + 1 + cont)
+                            txtBMA = FindControls("txtBMA" & iLoop + 1 + cont)
                         Loop
 
-                        If CDbl(arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0)) = 0 Then
-                            cont = "15"
+                        If CDbl(arrGrid(2, iLoop + cont) + sqlDB.nz(txtBMA.Text, 0)) = 0 Then
+                            cont = 15
                         Else
                             'added this to prevent negative stocks
-                            cont += (total / CDbl(arrGrid(2, iLoop + cont) + sqlDB.nz(txt2.Text, 0)))
+                            cont += (total / CDbl(arrGrid(2, iLoop + cont) + sqlDB.nz(txtBMA.Text, 0)))
 
                         End If
 
                     Catch drz As DivideByZeroException
-                        cont = "15"
+                        cont = 15
                     Catch idx As IndexOutOfRangeException
                         If CDbl(arrGrid(2, iLoop + cont - 1) + sqlDB.nz(txtBMA15.Text, 0)) > 0 Then
                             cont += Math.Round(total / CDbl(arrGrid(2, iLoop + cont - 1) + sqlDB.nz(txtBMA15.Text, 0)), 2, MidpointRounding.AwayFromZero)
                         Else
-                            cont = "15"
+                            cont = 15
                         End If
 
                         If cont > 15 Then cont = 15
                         If cont < -15 Then cont = -15
 
                     Catch tex As Exception
-                        tex = tex
                     Finally
-                        lbl5.Text = Math.Round(cont, 2, MidpointRounding.AwayFromZero)
+                        lblMonths.Text = Math.Round(cont, 2, MidpointRounding.AwayFromZero)
 
                     End Try
 
-                    If lbl5.Text > dblVariance + 0.5 Then
-                        lbl5.ForeColor = Color.Red
-                    ElseIf lbl5.Text < dblVariance - 0.5 Then
-                        lbl5.ForeColor = Color.Green
+                    If lblMonths.Text > dblVariance + 0.5 Then
+                        lblMonths.ForeColor = Color.Red
+                    ElseIf lblMonths.Text < dblVariance - 0.5 Then
+                        lblMonths.ForeColor = Color.Green
                     Else
-                        lbl5.ForeColor = Color.Black
+                        lblMonths.ForeColor = Color.Black
                     End If
 
-                    dt0.Rows(10).Item(arrGrid(0, iLoop - 1)) = lbl5.Text
+                    dt0.Rows(10).Item(arrGrid(0, iLoop - 1)) = lblMonths.Text
 
                     ctl = strColumn(1) & iLoop + 1
-                    lbl1 = FindControls(ctl) 'opening label
+                    lblOpening = FindControls(ctl)
 
                     'test additional rows
 
-                    If lbl2.Text = 0 And CDbl(arrGrid(1, iLoop)) <> 0 Then
+                    If lblClosing.Text = 0 And CDbl(arrGrid(1, iLoop)) <> 0 Then
                     ElseIf arrAdditional(0, iLoop) > 0 Then
-                        lbl1.Text = arrAdditional(0, iLoop)
+                        lblOpening.Text = arrAdditional(0, iLoop)
                     Else
-                        lbl1.Text = lbl2.Text
+                        lblOpening.Text = lblClosing.Text
                         arrDec(1, iLoop) = arrDec(10, iLoop - 1)
                     End If
 
                 Catch exNull As NullReferenceException
                 Catch ex As Exception
-                    ex = ex
                 End Try
 
                 cont = 0
-                dbl1 = 0
+                dblIn = 0
             Next
 
         Catch ex As Exception
-            ex = ex
         End Try
 
 
@@ -358,7 +354,7 @@ Partial Public Class ProductPeriod
         Dim iLoop As Integer
         Dim strClass As String = "white"
 
-        Dim intMonth, intYear, intEndDate As String
+        Dim intMonth, intEndDate As String
         Dim hTDR As String = "<td style='border-bottom: 1px solid black; background-color: #EEEEEE;' class='headings' width='28.5%'>SKU</td>"
 
         lblReport.Text = ""
@@ -369,7 +365,6 @@ Partial Public Class ProductPeriod
         Try
 
 
-            intYear = strDate.Substring(0, 4)
             intMonth = strDate.Substring(4, 2)
 
             If CInt(intMonth) = 1 Then
