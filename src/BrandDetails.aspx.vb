@@ -32,11 +32,6 @@ Public Class BrandDetails
             Session("strPage") = "BrandDetails"
             ' A missing BID converts to 0, which puts the page in add mode.
             BrandID = Request.QueryString("BID")
-            Try
-                Dim x As Integer = BrandID
-            Catch ex As Exception
-                BrandID = 0
-            End Try
 
             If BrandID <> 0 Then
                 Dim r As DataRow

@@ -39,8 +39,7 @@ Public Class ImportList
             strTable &= "</table>"
             ds.Clear()
         Catch ex As Exception
-            Dim strError As String = "No import logs found!"
-            lblTable.Text = strError
+            lblTable.Text = "No import logs found!"
             Exit Sub
         End Try
         lblTable.Text = str & strTable

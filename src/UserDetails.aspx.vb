@@ -23,7 +23,6 @@ Public Class UserDetails
 
             Try ' to work out if UserID is numeric
                 UserID = Request.QueryString("UID")
-                Dim userIDTest As Integer = UserID
             Catch ex As Exception
                 UserID = 0
             End Try
